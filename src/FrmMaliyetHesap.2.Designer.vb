@@ -1,0 +1,54 @@
+Partial Class FrmMaliyetHesap
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents LabelControl2 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl1 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents XtraTabControl1 As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents tabKriterler As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents txtOzelKod11 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents lblOzkod1 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents tabRapor As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents GroupControl3 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents chkAlacakBakiyesi As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkCalismayanKartlar As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkCalisanKartlar As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents chkBorcBakiyesi As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents GroupControl1 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents LabelControl15 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblOzkod3 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblOzkod2 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtOzelKod15 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents lblOzkod4 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtOzelKod14 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents lblOzkod5 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtOzelKod12 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtOzelKod13 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents GroupControl2 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents chkModuller As DevExpress.XtraEditors.CheckedListBoxControl
+    Friend WithEvents LabelControl3 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents GroupControl4 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents LabelControl4 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtOzelKod25 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents LabelControl13 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtOzelKod24 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtOzelKod22 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtOzelKod21 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtOzelKod23 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents XtraTabControl2 As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents tabDetay As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents GroupControl6 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents GroupControl5 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents CheckedListBoxFisTipleri As DevExpress.XtraEditors.CheckedListBoxControl
+    Friend WithEvents PivotGridField1 As DevExpress.XtraPivotGrid.PivotGridField
+    Friend WithEvents txtSonTar As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents lblOzkod21 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblOzkod23 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblOzkod22 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblOzkod24 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblOzkod25 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents GroupControl7 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents CheckedListBoxIslemCinsi As DevExpress.XtraEditors.CheckedListBoxControl
+    Friend WithEvents colSTKFISOZKOD1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colSTKFISOZKOD2 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colSTKFISOZKOD3 As DevExpress.XtraGrid.Columns.GridColumn
+End Class

@@ -1,0 +1,54 @@
+Partial Class FrmMaliyetHesap
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents colSTKFISACIKLAMA1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colSTKFISACIKLAMA2 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colSTKFISACIKLAMA3 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+    Friend WithEvents Bar2 As DevExpress.XtraBars.Bar
+    Friend WithEvents btnListe As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnTemizle As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnKapat As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents btnDisaVer As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnYazdir As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents txtIlkTar As DevExpress.XtraEditors.DateEdit
+    Friend WithEvents btnFisTipiTumIsaretle As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnFisTipiTumKaldir As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu1 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem2 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnIslemCinsiTumIsaretle As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnIslemCinsiTumKaldir As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnIslemTipiTumIsaretle As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnIslemTipiTumKaldir As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu2 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents btnModulTumIsaretle As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnModulTumKaldir As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu3 As DevExpress.XtraBars.PopupMenu
+    Public WithEvents txtStkKodu As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents colSTKHARREFNO As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents txtGuncelleyen As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtEkleyen As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents LabelControl18 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents LabelControl17 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents GroupControl8 As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents txtStkAdi2 As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtStkAdi As DevExpress.XtraEditors.TextEdit
+    Public WithEvents txtStkKodu2 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents txtStkHarOzKod1 As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents LabelControl5 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents txtDepoKodu As DevExpress.XtraEditors.ButtonEdit
+    Friend WithEvents LabelControl7 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents GroupControl9 As DevExpress.XtraEditors.GroupControl
+    Public WithEvents GridControl1 As DevExpress.XtraGrid.GridControl
+    Public WithEvents GridViewMaliyetDetay As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents GridColumn21 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents GridColumn1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents GridColumn2 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colSTKOZKOD1 As DevExpress.XtraGrid.Columns.GridColumn
+    Friend WithEvents colSTKOZKOD2 As DevExpress.XtraGrid.Columns.GridColumn
+End Class
