@@ -752,7 +752,7 @@ WHERE T1.URTISHARID = @URTISHARID"
     ''' Blank or whitespace text counts as 0. Any other text goes through CDec, which throws on
     ''' non-numeric input, and the error lands in the caller's Catch.
     ''' </summary>
-    Private Function DecimalDeger(deger As String) As Decimal
+    Friend Shared Function DecimalDeger(deger As String) As Decimal
         If String.IsNullOrWhiteSpace(deger) Then
             Return 0D
         End If
@@ -760,7 +760,7 @@ WHERE T1.URTISHARID = @URTISHARID"
         Return CDec(deger)
     End Function
 
-    Private Sub MaliyetToplaminaEkle(toplam As MaliyetToplam, satir As MaliyetToplam)
+    Friend Shared Sub MaliyetToplaminaEkle(toplam As MaliyetToplam, satir As MaliyetToplam)
         toplam.SatinalmaMaliyet += satir.SatinalmaMaliyet
         toplam.SatinalmaMaliyetEuro += satir.SatinalmaMaliyetEuro
         toplam.SatinalmaMaliyetUsd += satir.SatinalmaMaliyetUsd
@@ -776,7 +776,7 @@ WHERE T1.URTISHARID = @URTISHARID"
         toplam.ToplamSure += satir.ToplamSure
     End Sub
 
-    Private Sub DovizBilgisiYukle(maliyet As MaliyetToplam, komut As SqlClient.SqlCommand, dtFiyat As DataTable, varsayilanTarih As Date)
+    Friend Shared Sub DovizBilgisiYukle(maliyet As MaliyetToplam, komut As SqlClient.SqlCommand, dtFiyat As DataTable, varsayilanTarih As Date)
         Dim kurTarihi As Date = varsayilanTarih
         If dtFiyat.Columns.Contains("STKHARTAR") AndAlso Not IsDBNull(dtFiyat.Rows(0)!STKHARTAR) Then
             kurTarihi = CDate(dtFiyat.Rows(0)!STKHARTAR).Date
@@ -785,7 +785,7 @@ WHERE T1.URTISHARID = @URTISHARID"
         DovizKurlariniYukle(maliyet, komut, kurTarihi)
     End Sub
 
-    Private Sub GuncelDovizBilgisiYukle(maliyet As MaliyetToplam, komut As SqlClient.SqlCommand)
+    Friend Shared Sub GuncelDovizBilgisiYukle(maliyet As MaliyetToplam, komut As SqlClient.SqlCommand)
         DovizKurlariniYukle(maliyet, komut, Date.Today)
     End Sub
 
@@ -794,7 +794,7 @@ WHERE T1.URTISHARID = @URTISHARID"
     ''' rate uses the next later one. With none later the rate is 0, and that currency's amounts
     ''' stay 0. KurTarihi records the requested date, not the date of the rate found.
     ''' </summary>
-    Private Sub DovizKurlariniYukle(maliyet As MaliyetToplam, komut As SqlClient.SqlCommand, kurTarihi As Date)
+    Friend Shared Sub DovizKurlariniYukle(maliyet As MaliyetToplam, komut As SqlClient.SqlCommand, kurTarihi As Date)
         maliyet.KurTarihi = kurTarihi.Date
 
         ' A separate command is used so komut's CommandText and parameters are not touched.
@@ -820,7 +820,7 @@ WHERE T1.URTISHARID = @URTISHARID"
     ''' <summary>
     ''' A zero rate leaves that currency's fields at 0 instead of dividing by zero.
     ''' </summary>
-    Private Sub DovizMaliyetleriniHesapla(maliyet As MaliyetToplam)
+    Friend Shared Sub DovizMaliyetleriniHesapla(maliyet As MaliyetToplam)
         If maliyet.EurKur <> 0 Then
             maliyet.SatinalmaMaliyetEuro = maliyet.SatinalmaMaliyet / maliyet.EurKur
             maliyet.IscilikMaliyetEuro = maliyet.IscilikMaliyet / maliyet.EurKur
@@ -843,7 +843,7 @@ WHERE T1.URTISHARID = @URTISHARID"
     ''' and a missing MdlSonTarih is sent as the current date and time. Size -1 makes the list
     ''' parameters nvarchar(max).
     ''' </summary>
-    Private Function MaliyetGetir(ByVal komut As SqlClient.SqlCommand, ByVal stkkod As String _
+    Friend Shared Function MaliyetGetir(ByVal komut As SqlClient.SqlCommand, ByVal stkkod As String _
                                   , MdlSartGcFlag As String _
                                   , MdlSartFisTipi As String _
                                   , MdlSartKaynak As String _
