@@ -5,7 +5,7 @@ INSERT INTO qrmaster.kulkart (kulkod, kuladi, kulkisitkod) VALUES
 
 -- Module 2 (Muhasebe), line 1: the stock cost listing of a restricted user shows raw materials only.
 INSERT INTO qrmaster.kisit (kisitkod, kisitmodul, kisitsira, kisitsart) VALUES
-    ('HAMMADDE', 2, 1, 'T1.STKOZKOD1 = ''HAM''');
+    ('HAMMADDE', 2, 1, 'T1.STKOZKOD1 = ''HAMMADDE''');
 
 INSERT INTO qrsirket.baslik (basmodul, bastip, bassaha, basadi) VALUES
     (1, 1, 1, 'Ürün Grubu'),

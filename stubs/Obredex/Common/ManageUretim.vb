@@ -1,6 +1,6 @@
 ' Stand-in for the maker's shared library ObredexCommon (not to be had): theoretical cost of an item and of a
 ' recipe line. The result class and the cost helpers are the production-order screen's own.
-Imports Uretim = Global.QualeRio.FrmMaliyetHesapUretimEmri
+Imports Uretim = QualeRio.FrmMaliyetHesapUretimEmri
 
 Namespace Global.ObredexCommon.Obredex.Data.TTech.Manage
     Public Class ManageUretim

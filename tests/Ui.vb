@@ -1,0 +1,63 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs the screens as the program does: settings read by Program.Ayarla, every form on one UI
+''' thread with its own message loop. Tests act through it as a user would and answer dialogs by
+''' finding them among the open forms.
+''' </summary>
+Public Module Ui
+    Private ReadOnly kontrol As Control
+
+    Sub New()
+        Dim hazir As New ManualResetEvent(False)
+        Dim t As New Thread(Sub()
+                                Dim c As New Control()
+                                c.CreateControl()
+                                Dim h = c.Handle
+                                kontrol = c
+                                Program.Ayarla()
+                                hazir.Set()
+                                Application.Run()
+                            End Sub)
+        t.IsBackground = True
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        hazir.WaitOne()
+    End Sub
+
+    Public Sub Calistir(eylem As Action)
+        kontrol.Invoke(eylem)
+    End Sub
+
+    Public Function Calistir(Of T)(islem As Func(Of T)) As T
+        Return DirectCast(kontrol.Invoke(islem), T)
+    End Function
+
+    ''' <summary>Opens a screen as Sub Main does for the argument, shown and loaded.</summary>
+    Public Function Ac(Of TForm As Form)(arguman As String) As TForm
+        Return Calistir(Function()
+                            Dim f = DirectCast(Program.Ekran(arguman), TForm)
+                            f.Show()
+                            Application.DoEvents()
+                            Return f
+                        End Function)
+    End Function
+
+    ''' <summary>
+    ''' Starts an action that opens a modal dialog of type TForm, waits for the dialog, lets cevap
+    ''' answer it on the UI thread, then waits for the action to end.
+    ''' </summary>
+    Public Sub Diyalog(Of TForm As Form)(eylem As Action, cevap As Action(Of TForm))
+        Dim sonuc = kontrol.BeginInvoke(eylem)
+        Dim bitis = Date.Now.AddSeconds(30)
+        Dim diyalog As TForm = Nothing
+        Do While diyalog Is Nothing
+            If Date.Now > bitis Then Throw New TimeoutException("No dialog " & GetType(TForm).Name)
+            Thread.Sleep(100)
+            diyalog = Calistir(Function() Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(f) f.Visible))
+        Loop
+        Calistir(Sub() cevap(diyalog))
+        If Not sonuc.AsyncWaitHandle.WaitOne(30000) Then Throw New TimeoutException("The action did not end")
+        kontrol.EndInvoke(sonuc)
+    End Sub
+End Module
