@@ -6,24 +6,29 @@ Imports System.Threading
 ''' finding them among the open forms.
 ''' </summary>
 Public Module Ui
-    Private ReadOnly kontrol As Control
+    Private kontrolUi As Control
 
-    Sub New()
-        Dim hazir As New ManualResetEvent(False)
-        Dim t As New Thread(Sub()
-                                Dim c As New Control()
-                                c.CreateControl()
-                                Dim h = c.Handle
-                                kontrol = c
-                                Program.Ayarla()
-                                hazir.Set()
-                                Application.Run()
-                            End Sub)
-        t.IsBackground = True
-        t.SetApartmentState(ApartmentState.STA)
-        t.Start()
-        hazir.WaitOne()
-    End Sub
+    ''' <summary>The UI thread, started on first use: settings read, then a message loop.</summary>
+    Private Function kontrol() As Control
+        SyncLock GetType(Ui)
+            If kontrolUi IsNot Nothing Then Return kontrolUi
+            Dim hazir As New ManualResetEvent(False)
+            Dim t As New Thread(Sub()
+                                    Dim c As New Control()
+                                    c.CreateControl()
+                                    Dim h = c.Handle
+                                    Program.Ayarla()
+                                    kontrolUi = c
+                                    hazir.Set()
+                                    Application.Run()
+                                End Sub)
+            t.IsBackground = True
+            t.SetApartmentState(ApartmentState.STA)
+            t.Start()
+            hazir.WaitOne()
+            Return kontrolUi
+        End SyncLock
+    End Function
 
     Public Sub Calistir(eylem As Action)
         kontrol.Invoke(eylem)

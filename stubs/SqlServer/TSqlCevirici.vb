@@ -208,7 +208,7 @@ Public Class TSqlCevirici
             ElseIf k = "LIKE" Then
                 ' Case-insensitive, as the server's CI collation compares.
                 t(i) = "ILIKE"
-            ElseIf k = "SELECT" AndAlso Buyuk(t, Sonraki(t, i)) = "TOP" Then
+            ElseIf k = "SELECT" AndAlso (Buyuk(t, Sonraki(t, i)) = "TOP" OrElse (Buyuk(t, Sonraki(t, i)) = "DISTINCT" AndAlso Buyuk(t, Sonraki(t, Sonraki(t, i))) = "TOP")) Then
                 SelectTop(t, i)
             ElseIf k = "CAST" AndAlso Uyar(t, i, son, "CAST", "(") AndAlso Buyuk(t, Sonraki(t, son)).StartsWith("'<") Then
                 XmlDizisi(t, i)
@@ -270,6 +270,7 @@ Public Class TSqlCevirici
     ''' <summary>SELECT TOP n … → SELECT … LIMIT n, the LIMIT going where that SELECT ends (closing parenthesis, UNION or statement end).</summary>
     Private Shared Sub SelectTop(t As List(Of String), i As Integer)
         Dim top = Sonraki(t, i)
+        If Buyuk(t, top) = "DISTINCT" Then top = Sonraki(t, top)
         Dim nBas = Sonraki(t, top)
         Dim nSon = If(t(nBas) = "(", Kapanis(t, nBas), nBas)
         Dim n = Metin(t, nBas, nSon)

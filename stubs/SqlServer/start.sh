@@ -10,7 +10,7 @@ PGPORT=${QR_PGPORT:-54329}
 TDSPORT=${QR_TDSPORT:-14330}
 LOG=${QR_LOG:-/var/tmp/qualerio-sqlserver.log}
 VT=qualerio
-pgsu() { if [ "$(id -u)" = 0 ]; then su postgres -s /bin/bash -c "$1"; else bash -c "$1"; fi; }
+pgsu() { if [ "$(id -u)" = 0 ]; then su postgres -s /bin/bash -c "$1" 9>&-; else bash -c "$1" 9>&-; fi; }
 dinliyor() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 
 exec 9>/tmp/qualerio-start.lock
@@ -38,7 +38,7 @@ dinliyor "$TDSPORT" && exit 0
 
 cd "$KOK/stubs/SqlServer"
 dotnet build -c Release -nologo -v q SqlServerStandIn.vbproj >/tmp/qualerio-sqlserver-build.log 2>&1 9>&- || { cat /tmp/qualerio-sqlserver-build.log >&2; exit 1; }
-QR_PG="Host=127.0.0.1;Port=$PGPORT;Username=postgres;Database=$VT" nohup dotnet bin/Release/net10.0/SqlServerStandIn.dll "$TDSPORT" >"$LOG" 2>&1 9>&- &
+QR_PG="Host=127.0.0.1;Port=$PGPORT;Username=postgres;Database=$VT" setsid nohup dotnet bin/Release/net10.0/SqlServerStandIn.dll "$TDSPORT" </dev/null >"$LOG" 2>&1 9>&- &
 for i in $(seq 1 150); do dinliyor "$TDSPORT" && { echo "SQL Server stand-in listening on 127.0.0.1:$TDSPORT"; exit 0; }; sleep 0.2; done
 echo "listener did not start, see $LOG" >&2
 exit 1
