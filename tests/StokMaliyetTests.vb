@@ -1,4 +1,7 @@
+Imports ObredexCommon
 Imports ObredexCommon.Obredex.Editors
+Imports ObredexForms
+Imports ObredexStokForms
 Imports QualeRio
 
 ''' <summary>The stock cost screen, opened as Sub Main opens it with no argument, on the sample data.</summary>
@@ -64,5 +67,164 @@ Public Class StokMaliyetTests
                         Assert.Equal(0, f.GridViewMaliyetDetay.DataRowCount)
                         f.Dispose()
                     End Sub)
+    End Sub
+    <Fact>
+    Public Sub Stok_kodu_Enter_ile_okunur_ve_CtrlArti_araligi_kopyalar()
+        Dim f = Ac()
+        Ui.Calistir(Sub()
+                        f.txtStkKodu.Text = "HM-001"
+                        Tus(f.txtStkKodu, Keys.Enter)
+                        Assert.Equal("UN", f.txtStkAdi.Text)
+                        f.txtOzelKod11.Text = "HAMMADDE"
+                        Tus(f.txtStkKodu, Keys.Add Or Keys.Control)
+                        Assert.Equal({"HM-001", "UN", "HAMMADDE"}, {f.txtStkKodu2.Text, f.txtStkAdi2.Text, f.txtOzelKod21.Text})
+                        f.txtStkKodu2.Text = "HM-002"
+                        Tus(f.txtStkKodu2, Keys.Enter)
+                        Assert.Equal("ŞEKER", f.txtStkAdi2.Text)
+                        ' An unknown code keeps what was typed and the name shown.
+                        f.txtStkKodu2.Text = "YOK"
+                        Tus(f.txtStkKodu2, Keys.Enter)
+                        Assert.Equal({"YOK", "ŞEKER"}, {f.txtStkKodu2.Text, f.txtStkAdi2.Text})
+                        f.Dispose()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Secim_listeleri_editoru_doldurur_iptal_birakir()
+        Dim f = Ac()
+        Ui.Diyalog(Of FrmListStk)(Sub() f.txtStkKodu.PerformClick(f.txtStkKodu.Properties.Buttons(0)),
+                                  Sub(d)
+                                      d.txtAra.Text = "ŞEKER"
+                                      d.GridView1.FocusedRowHandle = 0
+                                      d.btnTamam.PerformClick()
+                                  End Sub)
+        ' The special-code editor's Tag picks the list: Tag 2 lists the second special codes.
+        Ui.Diyalog(Of FrmListOzkod)(Sub() f.txtOzelKod12.PerformClick(f.txtOzelKod12.Properties.Buttons(0)),
+                                    Sub(d)
+                                        Assert.Equal({"KURU", "SOĞUK"}, Enumerable.Range(0, d.GridView1.DataRowCount).Select(Function(i) d.GridView1.GetRowCellValue(i, "OZKKOD").ToString).OrderBy(Function(k) k))
+                                        d.btnIptal.PerformClick()
+                                    End Sub)
+        Ui.Diyalog(Of FrmListDepo)(Sub() f.txtDepoKodu.PerformClick(f.txtDepoKodu.Properties.Buttons(0)),
+                                   Sub(d)
+                                       d.GridView1.FocusedRowHandle = 1
+                                       d.btnTamam.PerformClick()
+                                   End Sub)
+        Ui.Calistir(Sub()
+                        Assert.Equal({"HM-002", "ŞEKER", "", "D02"}, {f.txtStkKodu.Text, f.txtStkAdi.Text, f.txtOzelKod12.Text, f.txtDepoKodu.Text})
+                        f.Dispose()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Kisitli_kullanici_listesi_daralir_hatali_kisit_SQL_hatasini_gosterir()
+        Islemler.KulInfo.KULKISITKOD = "HAMMADDE"
+        Try
+            Dim f = Ac()
+            Ui.Calistir(Sub()
+                            f.txtDepoKodu.Text = "D01"
+                            f.btnListe.PerformClick()
+                            Assert.Equal({"HM-001", "HM-002"}, Satirlar(f, "STKKOD").Select(Function(o) o.ToString))
+                            f.Dispose()
+                        End Sub)
+            Veri("INSERT INTO QRMASTER..KISIT (KISITKOD,KISITMODUL,KISITSIRA,KISITSART) VALUES ('BOZUK',2,1,'T1.YOKKOLON = 1')")
+            Islemler.KulInfo.KULKISITKOD = "BOZUK"
+            f = Ac()
+            Ui.Diyalog(Of MesajForm)(Sub()
+                                         f.txtDepoKodu.Text = "D01"
+                                         f.btnListe.PerformClick()
+                                     End Sub,
+                                     Sub(d)
+                                         Assert.Contains("yokkolon", d.lblMesaj.Text)
+                                         d.btnTamam.PerformClick()
+                                     End Sub)
+            Ui.Calistir(Sub() f.Dispose())
+        Finally
+            Islemler.KulInfo.KULKISITKOD = ""
+            Veri("DELETE FROM QRMASTER..KISIT WHERE KISITKOD='BOZUK'")
+        End Try
+    End Sub
+
+    Private Shared Sub Veri(sql As String)
+        Using baglan As New SqlClient.SqlConnection(Islemler.Command.Connection.ConnectionString)
+            baglan.Open()
+            Call New SqlClient.SqlCommand(sql, baglan).ExecuteNonQuery()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Temizle_ve_sag_tus_menuleri_kriterleri_ayarlar()
+        Dim f = Ac()
+        Ui.Calistir(Sub()
+                        Dim listeler = {f.CheckedListBoxFisTipleri, f.CheckedListBoxIslemCinsi, f.chkModuller}
+                        For Each liste In listeler
+                            liste.ContextMenuStrip.Items(1).PerformClick()
+                            Assert.False(Enumerable.Range(0, liste.ItemCount).Any(Function(i) liste.GetItemChecked(i)))
+                        Next
+                        f.CheckedListBoxFisTipleri.ContextMenuStrip.Items(0).PerformClick()
+                        Assert.True(Enumerable.Range(0, f.CheckedListBoxFisTipleri.ItemCount).All(Function(i) f.CheckedListBoxFisTipleri.GetItemChecked(i)))
+                        f.txtStkKodu.Text = "HM"
+                        f.txtOzelKod25.Text = "YERLİ"
+                        f.XtraTabControl1.SelectedTabPage = f.tabRapor
+                        f.btnTemizle.PerformClick()
+                        Assert.Equal(New Date(Date.Today.Year, 1, 1), CDate(f.txtIlkTar.EditValue))
+                        Assert.Equal(New Date(Date.Today.Year, 12, 31), CDate(f.txtSonTar.EditValue))
+                        Assert.Equal(Date.Today, CDate(f.txtDovTarihi.EditValue).Date)
+                        Assert.Equal({"", ""}, {f.txtStkKodu.Text, f.txtOzelKod25.Text})
+                        For Each liste In listeler
+                            Assert.True(Enumerable.Range(0, liste.ItemCount).All(Function(i) liste.GetItemChecked(i)))
+                        Next
+                        Assert.Same(f.tabKriterler, f.XtraTabControl1.SelectedTabPage)
+                        Assert.False(f.btnDisaVer.Enabled)
+                        f.Dispose()
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Disa_ver_dosyaya_yazar_yazdir_bossa_uyarir_doluysa_onizler()
+        Dim f = Ac()
+        Ui.Diyalog(Of MesajForm)(Sub() f.btnYazdir.PerformClick(),
+                                 Sub(d)
+                                     Assert.Equal("Yazdırılacak Veri Bulunamadı ...", d.lblMesaj.Text)
+                                     d.btnTamam.PerformClick()
+                                 End Sub)
+        Ui.Calistir(Sub()
+                        f.txtDepoKodu.Text = "D02"
+                        f.btnListe.PerformClick()
+                    End Sub)
+        Dim dosya = IO.Path.Combine(IO.Path.GetTempPath(), "qualerio-disaver.csv")
+        Dim disaVer = Ui.Baslat(Sub() f.btnDisaVer.PerformClick())
+        Dim frmExport = Ui.Bekle(Of FrmExport)()
+        Ui.Calistir(Sub() frmExport.txtDosya.Text = dosya)
+        Ui.Diyalog(Of MesajForm)(Sub() frmExport.btnKaydet.PerformClick(), Sub(d) d.btnTamam.PerformClick())
+        Ui.Bitir(disaVer)
+        Dim satirlar = IO.File.ReadAllLines(dosya)
+        Assert.Equal(4, satirlar.Length)
+        Assert.StartsWith("D02;AM-001;HAMUR;", satirlar(1))
+
+        f.txtStkKodu.Invoke(Sub() f.txtStkKodu.Text = "HM")
+        Dim yazdir = Ui.Baslat(Sub() f.btnYazdir.PerformClick())
+        Dim dizaynlar = Ui.Bekle(Of FrmListDizaynTip)()
+        Ui.Baslat(Sub()
+                      dizaynlar.GridView1.FocusedRowHandle = 1
+                      dizaynlar.btnTamam.PerformClick()
+                  End Sub)
+        Dim onizleme = Ui.Bekle(Of FrmOnizleme)()
+        Ui.Calistir(Sub()
+                        Assert.Equal({"HM-001", "HM-002", "HM-003", "HM-004"}, onizleme.Tablo.Rows.Cast(Of DataRow).Select(Function(r) r("STKKOD").ToString))
+                        Assert.Equal(280D, CDec(onizleme.Tablo.Rows(0)("BAKIYE")))
+                        onizleme.btnKapat.PerformClick()
+                    End Sub)
+        Ui.Bitir(yazdir)
+        Ui.Calistir(Sub() f.Dispose())
+    End Sub
+
+    <Fact>
+    Public Sub Kapat_degisiklikten_sonra_sorar()
+        Dim f = Ac()
+        Ui.Calistir(Sub() f.txtStkKodu.Text = "HM")
+        Ui.Diyalog(Of MesajForm)(Sub() f.btnKapat.PerformClick(), Sub(d) d.btnIptal.PerformClick())
+        Assert.False(Ui.Calistir(Function() f.IsDisposed))
+        Ui.Diyalog(Of MesajForm)(Sub() f.btnKapat.PerformClick(), Sub(d) d.btnTamam.PerformClick())
+        Assert.True(Ui.Calistir(Function() f.IsDisposed))
     End Sub
 End Class

@@ -48,21 +48,36 @@ Public Module Ui
                         End Function)
     End Function
 
-    ''' <summary>
-    ''' Starts an action that opens a modal dialog of type TForm, waits for the dialog, lets cevap
-    ''' answer it on the UI thread, then waits for the action to end.
-    ''' </summary>
-    Public Sub Diyalog(Of TForm As Form)(eylem As Action, cevap As Action(Of TForm))
-        Dim sonuc = kontrol.BeginInvoke(eylem)
-        Dim bitis = Date.Now.AddSeconds(30)
-        Dim diyalog As TForm = Nothing
-        Do While diyalog Is Nothing
-            If Date.Now > bitis Then Throw New TimeoutException("No dialog " & GetType(TForm).Name)
-            Thread.Sleep(100)
-            diyalog = Calistir(Function() Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(f) f.Visible))
-        Loop
-        Calistir(Sub() cevap(diyalog))
+    ''' <summary>Starts an action on the UI thread without waiting for it (one that opens a modal dialog).</summary>
+    Public Function Baslat(eylem As Action) As IAsyncResult
+        Return kontrol.BeginInvoke(eylem)
+    End Function
+
+    ''' <summary>Waits for a started action to end.</summary>
+    Public Sub Bitir(sonuc As IAsyncResult)
         If Not sonuc.AsyncWaitHandle.WaitOne(30000) Then Throw New TimeoutException("The action did not end")
         kontrol.EndInvoke(sonuc)
+    End Sub
+
+    ''' <summary>Waits until a dialog of type TForm is shown.</summary>
+    Public Function Bekle(Of TForm As Form)() As TForm
+        Dim bitis = Date.Now.AddSeconds(30)
+        Do
+            Dim diyalog = Calistir(Function() Application.OpenForms.OfType(Of TForm).FirstOrDefault(Function(f) f.Visible))
+            If diyalog IsNot Nothing Then Return diyalog
+            If Date.Now > bitis Then Throw New TimeoutException("No dialog " & GetType(TForm).Name)
+            Thread.Sleep(100)
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Starts an action that opens a modal dialog of type TForm, lets cevap answer the dialog on the
+    ''' UI thread, then waits for the action to end.
+    ''' </summary>
+    Public Sub Diyalog(Of TForm As Form)(eylem As Action, cevap As Action(Of TForm))
+        Dim sonuc = Baslat(eylem)
+        Dim diyalog = Bekle(Of TForm)()
+        Calistir(Sub() cevap(diyalog))
+        Bitir(sonuc)
     End Sub
 End Module
