@@ -21,7 +21,7 @@ Public Class StokMaliyetTests
     End Function
 
     <Fact>
-    Public Sub Acilis_fis_tiplerini_ve_ozel_kod_basliklarini_yukler()
+    Public Sub Acilis_fis_tiplerini_basliklari_bicimleri_ve_yerlesimi_yukler()
         Dim f = Ac()
         Ui.Calistir(Sub()
                         Assert.Equal({"1-DEVIR", "2-ALIS", "3-SATIS", "4-SARF", "5-URETIM"}, f.CheckedListBoxFisTipleri.Items.Select(Function(i) i.Description))
@@ -30,8 +30,22 @@ Public Class StokMaliyetTests
                         Assert.Equal("Menşei", f.lblOzkod25.Text)
                         Assert.Equal("Marka", f.colSTKOZKOD2.Caption)
                         Assert.Equal("n2", f.colMALIYET.DisplayFormat.FormatString)
-                        f.Dispose()
+                        f.colSTKBIRIM.Visible = False
+                        f.colDEPSTKBAKIYE.Width = 123
+                        f.Close()
                     End Sub)
+        ' The detail grid's layout comes back for the user on the next open.
+        Dim klasor = IO.Path.Combine(Islemler.LayoutPath, Islemler.KulKod)
+        Try
+            f = Ac()
+            Ui.Calistir(Sub()
+                            Assert.False(f.colSTKBIRIM.Visible)
+                            Assert.Equal(123, f.colDEPSTKBAKIYE.Width)
+                            f.Dispose()
+                        End Sub)
+        Finally
+            IO.Directory.Delete(klasor, True)
+        End Try
     End Sub
 
     <Fact>

@@ -107,7 +107,7 @@ Namespace DevExpress.XtraEditors
             editor.Dock = DockStyle.Fill
             Controls.Add(editor)
             AddHandler editor.KeyDown, Sub(s, e) OnKeyDown(e)
-            AddHandler editor.TextChanged, Sub(s, e) OnTextChanged(e)
+            AddHandler editor.TextChanged, Sub(s, e) If Not ozellik.IsLoading Then OnTextChanged(e)
             AddHandler ozellik.PropertiesChanged, Sub(s, e) Uygula()
             Size = New Size(100, 20)
         End Sub
@@ -433,7 +433,7 @@ Namespace DevExpress.XtraEditors
 
         Public Sub New()
             MyBase.New(New RepositoryItemCheckEdit, New CheckBox)
-            AddHandler Kutu.CheckedChanged, Sub(s, e) RaiseEvent CheckedChanged(Me, e)
+            AddHandler Kutu.CheckedChanged, Sub(s, e) If Not Properties.IsLoading Then RaiseEvent CheckedChanged(Me, e)
         End Sub
 
         Public ReadOnly Property Properties As RepositoryItemCheckEdit

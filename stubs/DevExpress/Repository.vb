@@ -189,10 +189,15 @@ Namespace DevExpress.XtraEditors.Repository
             RaiseEvent PropertiesChanged(Me, EventArgs.Empty)
         End Sub
 
+        ''' <summary>True between BeginInit and EndInit: the editor raises no change events then.</summary>
+        Public ReadOnly Property IsLoading As Boolean
+
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            _IsLoading = True
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            _IsLoading = False
             Degisti()
         End Sub
     End Class

@@ -1,5 +1,5 @@
 ' Stand-in for SQL Server: a TDS 7.4 listener on 127.0.0.1 handing each client connection to PostgreSQL.
-' Arguments: [port] (default 14330). Environment: QR_PG = Npgsql connection string.
+' Arguments: [port] (default 14330). Environment: QR_PG = Npgsql connection string; QR_SQLLOG=1 logs each rewritten statement.
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading

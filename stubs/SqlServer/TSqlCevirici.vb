@@ -326,28 +326,43 @@ Public Class TSqlCevirici
         Loop
     End Sub
 
-    ''' <summary>Marks a bare '' select item of a later UNION branch with its column index (SQL Server turns it into 0 when the column is numeric).</summary>
+    ''' <summary>Marks each bare '' select item of the branches around a UNION with its column index (SQL Server makes it 0 when the column is numeric).</summary>
     Private Shared Sub BirlesimBoslari(t As List(Of String))
         For u = 0 To t.Count - 1
             If Buyuk(t, u) <> "UNION" Then Continue For
             Dim s = Sonraki(t, u)
             If Buyuk(t, s) = "ALL" Then s = Sonraki(t, s)
-            If Buyuk(t, s) <> "SELECT" Then Continue For
-            Dim d = 0, j = s + 1
-            While j < t.Count
-                If t(j) = "(" Then d += 1
-                If t(j) = ")" Then d -= 1
-                If d < 0 OrElse (d = 0 AndAlso Buyuk(t, j) = "FROM") Then Exit While
-                j += 1
-            End While
-            Dim kalemler = Bol(t, s + 1, j - 1)
-            For k = 0 To kalemler.Count - 1
-                Dim a = Sonraki(t, kalemler(k)(0) - 1)
-                If a > kalemler(k)(1) OrElse t(a) <> "''" Then Continue For
-                Dim geri = Sonraki(t, a)
-                If geri <= kalemler(k)(1) AndAlso Buyuk(t, geri) = "AS" Then geri = Sonraki(t, geri)
-                If geri > kalemler(k)(1) OrElse Sonraki(t, geri) > kalemler(k)(1) Then t(a) = Bos & k & Bos
+            If Buyuk(t, s) = "SELECT" Then BosIsaretle(t, s)
+            Dim d = 0
+            For j = u - 1 To 0 Step -1
+                If t(j) = ")" Then d += 1
+                If t(j) = "(" Then
+                    If d = 0 Then Exit For
+                    d -= 1
+                End If
+                If d = 0 AndAlso Buyuk(t, j) = "SELECT" Then
+                    BosIsaretle(t, j)
+                    Exit For
+                End If
             Next
+        Next
+    End Sub
+
+    Private Shared Sub BosIsaretle(t As List(Of String), s As Integer)
+        Dim d = 0, j = s + 1
+        While j < t.Count
+            If t(j) = "(" Then d += 1
+            If t(j) = ")" Then d -= 1
+            If d < 0 OrElse (d = 0 AndAlso {"FROM", "UNION"}.Contains(Buyuk(t, j))) Then Exit While
+            j += 1
+        End While
+        Dim kalemler = Bol(t, s + 1, j - 1)
+        For k = 0 To kalemler.Count - 1
+            Dim a = Sonraki(t, kalemler(k)(0) - 1)
+            If a > kalemler(k)(1) OrElse t(a) <> "''" Then Continue For
+            Dim geri = Sonraki(t, a)
+            If geri <= kalemler(k)(1) AndAlso Buyuk(t, geri) = "AS" Then geri = Sonraki(t, geri)
+            If geri > kalemler(k)(1) OrElse Sonraki(t, geri) > kalemler(k)(1) Then t(a) = Bos & k & Bos
         Next
     End Sub
 End Class

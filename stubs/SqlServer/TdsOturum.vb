@@ -189,7 +189,7 @@ Public Class TdsOturum
         Dim adUz = BitConverter.ToUInt16(veri, o) : o += 2
         Dim ad As String
         If adUz = &HFFFF Then
-            ad = If(BitConverter.ToUInt16(veri, o) = 10, "sp_executesql", "?")
+            ad = If(BitConverter.ToUInt16(veri, o) = 10, "sp_executesql", Nothing)
             o += 2
         Else
             ad = Encoding.Unicode.GetString(veri, o, adUz * 2)
@@ -208,9 +208,11 @@ Public Class TdsOturum
             End While
             Dim sql As String
             Dim prm As New Dictionary(Of String, NpgsqlParameter)(StringComparer.OrdinalIgnoreCase)
-            If ad.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase) Then
+            If "sp_executesql".Equals(ad, StringComparison.OrdinalIgnoreCase) Then
                 sql = CStr(degerler(0).Value)
                 For k = 2 To adlar.Count - 1 : prm(adlar(k)) = degerler(k) : Next
+            ElseIf ad Is Nothing Then
+                Throw New NotSupportedException("Of the numbered system procedures only sp_executesql is served.")
             Else
                 ' A procedure called by name: EXEC name @A = @A, …
                 For k = 0 To adlar.Count - 1 : prm(adlar(k)) = degerler(k) : Next

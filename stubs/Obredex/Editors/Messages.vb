@@ -57,6 +57,7 @@ Namespace Global.ObredexCommon.Obredex.Editors
             Controls.Add(alt)
             AcceptButton = btnTamam
             CancelButton = If(soru, btnIptal, btnTamam)
+            ActiveControl = btnTamam
         End Sub
     End Class
 End Namespace

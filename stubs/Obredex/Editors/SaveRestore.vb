@@ -2,7 +2,7 @@
 Namespace Global.ObredexCommon.Obredex.Editors
     ''' <summary>
     ''' Keeps a view's layout in LayoutPath\KulKod\FormName.ViewName.txt, one line per column or field:
-    ''' FieldName|Visible or Area|VisibleIndex or AreaIndex|Width. Restores it when called and saves it when
+    ''' Name (FieldName when unnamed)|Visible or Area|VisibleIndex or AreaIndex|Width. Restores it when called and saves it when
     ''' the view's form closes.
     ''' </summary>
     Public Class SaveRestore
@@ -58,14 +58,18 @@ Namespace Global.ObredexCommon.Obredex.Editors
             Dim liste As New List(Of String)
             If TypeOf nesne Is DevExpress.XtraPivotGrid.PivotGridControl Then
                 For Each f As DevExpress.XtraPivotGrid.PivotGridField In DirectCast(nesne, DevExpress.XtraPivotGrid.PivotGridControl).Fields
-                    liste.Add(String.Join("|", f.FieldName, CInt(f.Area), f.AreaIndex, f.Width))
+                    liste.Add(String.Join("|", Anahtar(f.Name, f.FieldName), CInt(f.Area), f.AreaIndex, f.Width))
                 Next
             Else
                 For Each c As DevExpress.XtraGrid.Columns.GridColumn In DirectCast(nesne, DevExpress.XtraGrid.Views.Grid.GridView).Columns
-                    liste.Add(String.Join("|", c.FieldName, c.Visible, c.VisibleIndex, c.Width))
+                    liste.Add(String.Join("|", Anahtar(c.Name, c.FieldName), c.Visible, c.VisibleIndex, c.Width))
                 Next
             End If
             Return liste
+        End Function
+
+        Private Shared Function Anahtar(ad As String, alan As String) As String
+            Return If(String.IsNullOrEmpty(ad), alan, ad)
         End Function
 
         Private Shared Sub Yukle(nesne As Object, satirlar As String())
@@ -74,7 +78,7 @@ Namespace Global.ObredexCommon.Obredex.Editors
                 Dim alanlar = DirectCast(nesne, DevExpress.XtraPivotGrid.PivotGridControl).Fields
                 For Each p In kayitlar
                     For Each f As DevExpress.XtraPivotGrid.PivotGridField In alanlar
-                        If f.FieldName <> p(0) Then Continue For
+                        If Anahtar(f.Name, f.FieldName) <> p(0) Then Continue For
                         f.Area = CType(CInt(p(1)), DevExpress.XtraPivotGrid.PivotArea)
                         f.AreaIndex = CInt(p(2))
                         f.Width = CInt(p(3))
@@ -83,7 +87,7 @@ Namespace Global.ObredexCommon.Obredex.Editors
             Else
                 Dim view = DirectCast(nesne, DevExpress.XtraGrid.Views.Grid.GridView)
                 For Each p In kayitlar
-                    Dim c = view.Columns.Cast(Of DevExpress.XtraGrid.Columns.GridColumn)().FirstOrDefault(Function(k) k.FieldName = p(0))
+                    Dim c = view.Columns.Cast(Of DevExpress.XtraGrid.Columns.GridColumn)().FirstOrDefault(Function(k) Anahtar(k.Name, k.FieldName) = p(0))
                     If c Is Nothing Then Continue For
                     c.Width = CInt(p(3))
                     c.Visible = CBool(p(1))

@@ -2,7 +2,7 @@
 Namespace Global.ObredexForms
     ''' <summary>
     ''' A list read from the database: the search box filters the rows on every column; OK or a double-click
-    ''' closes with DialogResult.OK and the selected rows (or the focused row) in Secilen; İptal returns Cancel.
+    ''' closes with DialogResult.OK and the focused row, then the other selected rows, in Secilen; İptal returns Cancel.
     ''' </summary>
     Public Class FrmListeTemel
         Inherits DevExpress.XtraEditors.XtraForm
@@ -69,8 +69,9 @@ Namespace Global.ObredexForms
         End Sub
 
         Private Sub Sec()
-            Dim satirlar = GridView1.GetSelectedRows().Where(Function(h) h >= 0).ToList()
-            If satirlar.Count = 0 AndAlso GridView1.FocusedRowHandle >= 0 Then satirlar.Add(GridView1.FocusedRowHandle)
+            Dim odak = GridView1.FocusedRowHandle
+            Dim satirlar = GridView1.GetSelectedRows().Where(Function(h) h >= 0 AndAlso h <> odak).ToList()
+            If odak >= 0 Then satirlar.Insert(0, odak)
             If satirlar.Count = 0 Then Return
             Secilen.Clear()
             For Each h In satirlar
