@@ -80,4 +80,37 @@ Public Module Ui
         Calistir(Sub() cevap(diyalog))
         Bitir(sonuc)
     End Sub
+
+    ''' <summary>Clicks the first button of a row's in-place button editor, as the user clicks it in the grid.</summary>
+    Public Sub SatirDugmesi(view As DevExpress.XtraGrid.Views.Grid.GridView, satir As Integer, dugme As DevExpress.XtraEditors.Repository.RepositoryItemButtonEdit)
+        view.FocusedRowHandle = satir
+        view.FocusedColumn = view.Columns.Cast(Of DevExpress.XtraGrid.Columns.GridColumn).First(Function(c) c.ColumnEdit Is dugme)
+        view.ShowEditor()
+        DirectCast(view.ActiveEditor, DevExpress.XtraEditors.ButtonEdit).PerformClick(dugme.Buttons(0))
+    End Sub
+
+    ''' <summary>The view's data rows as "a|b|c" of the fields: numbers rounded to 6 places, dates as yyyy-MM-dd.</summary>
+    Public Function Satirlar(view As DevExpress.XtraGrid.Views.Grid.GridView, ParamArray alanlar As String()) As String()
+        Dim yaz = Function(o As Object) If(TypeOf o Is Date, CDate(o).ToString("yyyy-MM-dd"),
+            If(TypeOf o Is Decimal OrElse TypeOf o Is Double, Math.Round(CDec(o), 6).ToString("0.######", Globalization.CultureInfo.InvariantCulture), Convert.ToString(o)))
+        Return Enumerable.Range(0, view.DataRowCount).Select(Function(i) String.Join("|", alanlar.Select(Function(a) yaz(view.GetRowCellValue(i, a))))).ToArray()
+    End Function
+
+    ''' <summary>Runs an action on the UI thread that should show no message; messages shown are closed and fail the test with their texts.</summary>
+    Public Sub Mesajsiz(eylem As Action)
+        Dim sonuc = Baslat(eylem)
+        Dim mesajlar As New List(Of String)
+        Dim bitis = Date.Now.AddSeconds(60)
+        Do Until sonuc.AsyncWaitHandle.WaitOne(100)
+            If Date.Now > bitis Then Throw New TimeoutException("The action did not end")
+            Calistir(Sub()
+                         For Each m In Application.OpenForms.OfType(Of ObredexCommon.Obredex.Editors.MesajForm).Where(Function(f) f.Visible).ToList()
+                             mesajlar.Add(m.lblMesaj.Text)
+                             m.btnTamam.PerformClick()
+                         Next
+                     End Sub)
+        Loop
+        kontrol.EndInvoke(sonuc)
+        Assert.Empty(mesajlar)
+    End Sub
 End Module
