@@ -158,11 +158,14 @@ Public Class StokMaliyetTests
         End Try
     End Sub
 
+    ''' <summary>Runs the tests' own SQL through the stand-in on the program's connection.</summary>
     Private Shared Sub Veri(sql As String)
-        Using baglan As New SqlClient.SqlConnection(Islemler.Command.Connection.ConnectionString)
-            baglan.Open()
-            Call New SqlClient.SqlCommand(sql, baglan).ExecuteNonQuery()
-        End Using
+        Ui.Calistir(Sub()
+                        Using baglan As New SqlClient.SqlConnection(Islemler.Command.Connection.ConnectionString)
+                            baglan.Open()
+                            Call New SqlClient.SqlCommand(sql, baglan).ExecuteNonQuery()
+                        End Using
+                    End Sub)
     End Sub
 
     <Fact>
@@ -240,5 +243,30 @@ Public Class StokMaliyetTests
         Assert.False(Ui.Calistir(Function() f.IsDisposed))
         Ui.Diyalog(Of MesajForm)(Sub() f.btnKapat.PerformClick(), Sub(d) d.btnTamam.PerformClick())
         Assert.True(Ui.Calistir(Function() f.IsDisposed))
+    End Sub
+    <Fact>
+    Public Sub Receteli_kalemde_istasyonsuz_operasyon_maliyetsiz_isaretlenir()
+        Veri("INSERT INTO QRSIRKET..STKKART (STKKOD,STKCINSI) VALUES ('TS-001','TEST')")
+        Veri("INSERT INTO QRSIRKET..STKHAR (STKHARSTKKOD,STKHARANADEPO,STKHARTAR,STKHARGCFLAG,STKHARTIPI,STKHARKAYNAK,STKHARMIKTAR) VALUES ('TS-001','D03','" & Date.Today.ToString("yyyy-MM-dd") & "',1,5,7,4)")
+        Veri("INSERT INTO QRSIRKET..TURTRECFIS (URTRECKOD,URTRECACIKLAMA,URTRECSTKKOD,URTRECTIP) VALUES ('TS-REC','TEST','TS-001',1)")
+        Veri("INSERT INTO QRSIRKET..TURTRECHAR (URTRECKOD,URTRECSTKKOD,URTRECSTKCINS,URTRECSTKBRM,URTRECMIKTAR,URTRECOPR,URTRECOPRSURE,URTRECSETUPSURE,URTRECISTASYON,URTRECSIRA) VALUES ('TS-REC','TS-001','TEST','AD',2,'R01;R02','00:10;00:20','00:05;','M01;',1)")
+        Try
+            Dim f = Ac()
+            Ui.Calistir(Sub()
+                            f.txtDepoKodu.Text = "D03"
+                            f.btnListe.PerformClick()
+                            ' R01: 10 min × 2 + 5 setup = 25 min at M01 (2 + 1 per minute); R02 has no station.
+                            Assert.Equal({"TS-001"}, Satirlar(f, "STKKOD").Select(Function(o) o.ToString))
+                            Assert.Equal(75D, CDec(Satirlar(f, "MALIYET")(0)))
+                            Assert.Equal(300D, CDec(Satirlar(f, "DEPOMALIYET")(0)))
+                            Assert.True(CBool(Satirlar(f, "MALIYETSIZSATIR")(0)))
+                            f.Dispose()
+                        End Sub)
+        Finally
+            Veri("DELETE FROM QRSIRKET..TURTRECHAR WHERE URTRECKOD='TS-REC'")
+            Veri("DELETE FROM QRSIRKET..TURTRECFIS WHERE URTRECKOD='TS-REC'")
+            Veri("DELETE FROM QRSIRKET..STKHAR WHERE STKHARSTKKOD='TS-001'")
+            Veri("DELETE FROM QRSIRKET..STKKART WHERE STKKOD='TS-001'")
+        End Try
     End Sub
 End Class

@@ -397,12 +397,6 @@ Namespace DevExpress.XtraGrid.Views.Base
     End Class
 End Namespace
 
-Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
-    ''' <summary>Named by an Imports line of the stock screen; no member of it is used.</summary>
-    Public NotInheritable Class GridHitInfo
-    End Class
-End Namespace
-
 Namespace DevExpress.XtraGrid.Views.Grid
     Public Class GridOptionsView
         Private altSatir As Boolean

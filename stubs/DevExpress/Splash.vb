@@ -51,9 +51,3 @@ Namespace DevExpress.XtraSplashScreen
         End Sub
     End Class
 End Namespace
-
-Namespace DevExpress.XtraPrinting
-    ''' <summary>Named by an Imports line of the recipe screen; no member of it is used.</summary>
-    Public NotInheritable Class PrintingSystem
-    End Class
-End Namespace

@@ -24,8 +24,4 @@ Namespace Global.ObredexComponents
             acik = Nothing
         End Sub
     End Class
-
-    ''' <summary>Named by an Imports line of the stock screen; no member of it is used.</summary>
-    Public NotInheritable Class GridDetayCol
-    End Class
 End Namespace
