@@ -123,8 +123,13 @@ Public Class StokMaliyetTests
                                        d.GridView1.FocusedRowHandle = 1
                                        d.btnTamam.PerformClick()
                                    End Sub)
+        Ui.Diyalog(Of FrmListKulKart)(Sub() f.txtGuncelleyen.PerformClick(f.txtGuncelleyen.Properties.Buttons(0)),
+                                      Sub(d)
+                                          d.GridView1.FocusedRowHandle = 1
+                                          d.btnTamam.PerformClick()
+                                      End Sub)
         Ui.Calistir(Sub()
-                        Assert.Equal({"HM-002", "ŞEKER", "", "D02"}, {f.txtStkKodu.Text, f.txtStkAdi.Text, f.txtOzelKod12.Text, f.txtDepoKodu.Text})
+                        Assert.Equal({"HM-002", "ŞEKER", "", "D02", "DEPOCU"}, {f.txtStkKodu.Text, f.txtStkAdi.Text, f.txtOzelKod12.Text, f.txtDepoKodu.Text, f.txtGuncelleyen.Text})
                         f.Dispose()
                     End Sub)
     End Sub
