@@ -40,7 +40,7 @@ Namespace DevExpress.XtraSplashScreen
             CloseForm()
             acik = DirectCast(Activator.CreateInstance(formType), Form)
             acik.Show()
-            acik.Refresh()
+            Application.DoEvents()
         End Sub
 
         Public Shared Sub CloseForm()

@@ -2,26 +2,18 @@
 Namespace Global.ObredexComponents
     Public Class ObredexWaitForm1
         Inherits DevExpress.XtraWaitForm.WaitForm
-        Private Shared acik As ObredexWaitForm1
-
         Public Sub New()
             SetCaption("Lütfen bekleyiniz...")
             SetDescription("İşlem yapılıyor...")
         End Sub
 
-        ''' <summary>Shows one wait form without blocking; the caller goes on working on the same thread.</summary>
+        ''' <summary>Shows the wait form without blocking, as the splash screen manager does.</summary>
         Public Shared Sub Goster()
-            Kapat()
-            acik = New ObredexWaitForm1()
-            acik.Show()
-            Application.DoEvents()
+            DevExpress.XtraSplashScreen.SplashScreenManager.ShowForm(GetType(ObredexWaitForm1))
         End Sub
 
         Public Shared Sub Kapat()
-            If acik Is Nothing Then Return
-            acik.Close()
-            acik.Dispose()
-            acik = Nothing
+            DevExpress.XtraSplashScreen.SplashScreenManager.CloseForm()
         End Sub
     End Class
 End Namespace
