@@ -22,9 +22,9 @@ Namespace Global.ObredexCommon.Obredex.Data.TTech.Manage
         ''' </summary>
         Public Function MaliyetHesaplaTeorik(receteKullan As Boolean, stkKod As String, miktar As Decimal, komut As SqlClient.SqlCommand,
                                             gcFlag As Integer, fisTipleri As String, kaynaklar As String, operasyon As String, seviye As Integer) As MaliyetToplam
-            Dim sonuc As New MaliyetToplam
             Dim satirlar As DataTable = If(receteKullan, ReceteSatirlari(komut, stkKod), New DataTable)
             If satirlar.Rows.Count > 0 Then
+                Dim sonuc As New MaliyetToplam
                 Dim satirlarById = satirlar.Rows.Cast(Of DataRow).ToDictionary(Function(r) r!ID.ToString)
                 For Each r As DataRow In satirlar.Rows
                     Dim satirMiktar As Decimal = ToplamMiktar(r, satirlarById)
@@ -44,14 +44,7 @@ Namespace Global.ObredexCommon.Obredex.Data.TTech.Manage
                 Return sonuc
             End If
 
-            Dim dtFiyat = Uretim.MaliyetGetir(komut, stkKod, gcFlag.ToString, fisTipleri, kaynaklar, operasyon)
-            If dtFiyat.Rows.Count > 0 Then
-                sonuc.SatinalmaMaliyet = Uretim.DecimalDeger(dtFiyat.Rows(0)!STKHARFIYAT.ToString)
-                Uretim.DovizBilgisiYukle(sonuc, komut, dtFiyat, Date.Today)
-            Else
-                sonuc.MaliyetsizSaha = True
-            End If
-            Return Sonuclandir(sonuc, 1)
+            Return SatinalmaMaliyeti(komut, stkKod, 1, gcFlag.ToString, fisTipleri, kaynaklar, operasyon)
         End Function
 
         ''' <summary>
@@ -62,18 +55,9 @@ Namespace Global.ObredexCommon.Obredex.Data.TTech.Manage
         Public Function MaliyetHesaplaTeorikSatir(stkKod As String, miktar As Decimal, komut As SqlClient.SqlCommand, gcFlag As String, fisTipleri As String,
                                                   kaynaklar As String, operasyon As String, siraNo As Integer, oprListe As String, sureListe As String,
                                                   setupListe As String, istasyonListe As String) As MaliyetToplam
-            Dim sonuc As New MaliyetToplam
-            If operasyon = "" Then
-                Dim dtFiyat = Uretim.MaliyetGetir(komut, stkKod, gcFlag, fisTipleri, kaynaklar, "")
-                If dtFiyat.Rows.Count > 0 Then
-                    sonuc.SatinalmaMaliyet = Uretim.DecimalDeger(dtFiyat.Rows(0)!STKHARFIYAT.ToString) * miktar
-                    Uretim.DovizBilgisiYukle(sonuc, komut, dtFiyat, Date.Today)
-                Else
-                    sonuc.MaliyetsizSaha = True
-                End If
-                Return Sonuclandir(sonuc, miktar)
-            End If
+            If operasyon = "" Then Return SatinalmaMaliyeti(komut, stkKod, miktar, gcFlag, fisTipleri, kaynaklar, "")
 
+            Dim sonuc As New MaliyetToplam
             Dim istasyon As String = ListeDegeri(istasyonListe, siraNo)
             Dim sure As Decimal = Dakika(ListeDegeri(sureListe, siraNo)) * miktar + Dakika(ListeDegeri(setupListe, siraNo))
             komut.Parameters.Clear()
@@ -88,6 +72,20 @@ Namespace Global.ObredexCommon.Obredex.Data.TTech.Manage
                 sonuc.IscilikMaliyet = sure * Uretim.DecimalDeger(dtMaliyet.Rows(0)!MAKISCILIKMALIYET.ToString)
                 sonuc.GenelUretimMaliyet = sure * Uretim.DecimalDeger(dtMaliyet.Rows(0)!MAKGENELURTMALIYET.ToString)
                 Uretim.GuncelDovizBilgisiYukle(sonuc, komut)
+            Else
+                sonuc.MaliyetsizSaha = True
+            End If
+            Return Sonuclandir(sonuc, miktar)
+        End Function
+
+        ''' <summary>Price of the latest movement that passes the filters × quantity, rates of that movement's date.</summary>
+        Private Shared Function SatinalmaMaliyeti(komut As SqlClient.SqlCommand, stkKod As String, miktar As Decimal, gcFlag As String,
+                                                  fisTipleri As String, kaynaklar As String, operasyon As String) As MaliyetToplam
+            Dim sonuc As New MaliyetToplam
+            Dim dtFiyat = Uretim.MaliyetGetir(komut, stkKod, gcFlag, fisTipleri, kaynaklar, operasyon)
+            If dtFiyat.Rows.Count > 0 Then
+                sonuc.SatinalmaMaliyet = Uretim.DecimalDeger(dtFiyat.Rows(0)!STKHARFIYAT.ToString) * miktar
+                Uretim.DovizBilgisiYukle(sonuc, komut, dtFiyat, Date.Today)
             Else
                 sonuc.MaliyetsizSaha = True
             End If
