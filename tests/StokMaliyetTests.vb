@@ -90,8 +90,14 @@ Public Class StokMaliyetTests
                         Tus(f.txtStkKodu, Keys.Enter)
                         Assert.Equal("UN", f.txtStkAdi.Text)
                         f.txtOzelKod11.Text = "HAMMADDE"
-                        Tus(f.txtStkKodu, Keys.Add Or Keys.Control)
-                        Assert.Equal({"HM-001", "UN", "HAMMADDE"}, {f.txtStkKodu2.Text, f.txtStkAdi2.Text, f.txtOzelKod21.Text})
+                    End Sub)
+        ' Ctrl+numpad-plus pressed on the X display as a user would, the character included.
+        Dim yer = Ui.Calistir(Function() f.txtStkKodu.PointToScreen(New Drawing.Point(20, f.txtStkKodu.Height \ 2)))
+        Diagnostics.Process.Start("xdotool", $"mousemove {yer.X} {yer.Y} click 1 key End ctrl+KP_Add").WaitForExit()
+        Threading.Thread.Sleep(1000)
+        Ui.Calistir(Sub()
+                        Application.DoEvents()
+                        Assert.Equal({"HM-001", "HM-001", "UN", "HAMMADDE"}, {f.txtStkKodu.Text, f.txtStkKodu2.Text, f.txtStkAdi2.Text, f.txtOzelKod21.Text})
                         f.txtStkKodu2.Text = "HM-002"
                         Tus(f.txtStkKodu2, Keys.Enter)
                         Assert.Equal("ŞEKER", f.txtStkAdi2.Text)

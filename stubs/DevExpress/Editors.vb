@@ -107,6 +107,8 @@ Namespace DevExpress.XtraEditors
             editor.Dock = DockStyle.Fill
             Controls.Add(editor)
             AddHandler editor.KeyDown, Sub(s, e) OnKeyDown(e)
+            ' As on Windows, a key pressed with Ctrl (not AltGr) types no printable character.
+            AddHandler editor.KeyPress, Sub(s, e) If (ModifierKeys And (Keys.Control Or Keys.Alt)) = Keys.Control AndAlso Not Char.IsControl(e.KeyChar) Then e.Handled = True
             AddHandler editor.TextChanged, Sub(s, e) If Not ozellik.IsLoading Then OnTextChanged(e)
             AddHandler ozellik.PropertiesChanged, Sub(s, e) Uygula()
             Size = New Size(100, 20)
