@@ -244,7 +244,7 @@ ORDER BY T1.STKKOD"
             cmd.Parameters.Clear()
 
             ' Binding happens before the cost columns are added and filled. The loop below reads
-            ' the rows through the bound view.
+            ' and writes the table rows, whatever the view's sorting or filter.
             GridControl1.DataSource = ds
 
             ds.Columns.Add("DEPOMALIYET", GetType(Decimal))
@@ -258,16 +258,15 @@ ORDER BY T1.STKKOD"
 
             ds.Columns.Add("MALIYETSIZSATIR", GetType(Boolean))
             ' With no rows, the cost columns stay DBNull and the loop is skipped.
-            If GridViewMaliyetDetay.RowCount = 0 Then
+            If ds.Rows.Count = 0 Then
             Else
-                ' Row handle i of the view is read while table row i is written, so this relies on
-                ' the view showing the rows in table order. That holds only while the view is
-                ' neither sorted nor filtered.
+                ' Table row i is both read and written, so a sorted or filtered view does not move
+                ' the costs onto other items.
                 For i As Integer = 0 To ds.Rows.Count - 1
                     Dim manageUretim As New Obredex.Data.TTech.Manage.ManageUretim(cmd, Islemler.MasterName, Islemler.KulKod, Islemler.SirketName)
-                    Dim StkKodu As String = GridViewMaliyetDetay.GetRowCellValue(i, "STKKOD").ToString
+                    Dim StkKodu As String = ds(i)("STKKOD").ToString
                     ' DEPSTKBAKIYE is never null here because the query wraps it in ISNULL.
-                    Dim StokBakiyesi As Decimal = CDec(GridViewMaliyetDetay.GetRowCellValue(i, "DEPSTKBAKIYE").ToString)
+                    Dim StokBakiyesi As Decimal = CDec(ds(i)("DEPSTKBAKIYE").ToString)
 
                     Dim DepMaliyetFiyat As Decimal = 0
 

@@ -65,6 +65,12 @@ Public Class StokMaliyetTests
                         Assert.Equal("Toplam=16.133,00", f.colDEPOMALIYET.SummaryText.Replace("16,133.00", "16.133,00"))
                         Assert.Same(f.tabRapor, f.XtraTabControl1.SelectedTabPage)
                         Assert.True(f.btnDisaVer.Enabled)
+                        ' Sorted by the user, the view keeps its order on the next listing and each item keeps its own cost.
+                        Dim tablo = f.GridControl1.Controls.OfType(Of DataGridView).First()
+                        tablo.Sort(tablo.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.DataPropertyName = "STKKOD"), ComponentModel.ListSortDirection.Descending)
+                        f.btnListe.PerformClick()
+                        Assert.Equal({"MM-001", "HM-002", "HM-001", "AM-002"}, Satirlar(f, "STKKOD").Select(Function(o) o.ToString))
+                        Assert.Equal({235.2D, 22D, 12.5D, 3.5D}, Satirlar(f, "MALIYET").Select(Function(o) Math.Round(CDec(o), 6)))
                         f.Dispose()
                     End Sub)
     End Sub
@@ -151,7 +157,7 @@ Public Class StokMaliyetTests
                             Assert.Equal({"HM-001", "HM-002"}, Satirlar(f, "STKKOD").Select(Function(o) o.ToString))
                             f.Dispose()
                         End Sub)
-            Veri("INSERT INTO QRMASTER..KISIT (KISITKOD,KISITMODUL,KISITSIRA,KISITSART) VALUES ('BOZUK',2,1,'T1.YOKKOLON = 1')")
+            Ui.Veri("INSERT INTO QRMASTER..KISIT (KISITKOD,KISITMODUL,KISITSIRA,KISITSART) VALUES ('BOZUK',2,1,'T1.YOKKOLON = 1')")
             Islemler.KulInfo.KULKISITKOD = "BOZUK"
             f = Ac()
             Ui.Diyalog(Of MesajForm)(Sub()
@@ -165,18 +171,8 @@ Public Class StokMaliyetTests
             Ui.Calistir(Sub() f.Dispose())
         Finally
             Islemler.KulInfo.KULKISITKOD = ""
-            Veri("DELETE FROM QRMASTER..KISIT WHERE KISITKOD='BOZUK'")
+            Ui.Veri("DELETE FROM QRMASTER..KISIT WHERE KISITKOD='BOZUK'")
         End Try
-    End Sub
-
-    ''' <summary>Runs the tests' own SQL through the stand-in on the program's connection.</summary>
-    Private Shared Sub Veri(sql As String)
-        Ui.Calistir(Sub()
-                        Using baglan As New SqlClient.SqlConnection(Islemler.Command.Connection.ConnectionString)
-                            baglan.Open()
-                            Call New SqlClient.SqlCommand(sql, baglan).ExecuteNonQuery()
-                        End Using
-                    End Sub)
     End Sub
 
     <Fact>
@@ -257,10 +253,10 @@ Public Class StokMaliyetTests
     End Sub
     <Fact>
     Public Sub Receteli_kalemde_istasyonsuz_operasyon_maliyetsiz_isaretlenir()
-        Veri("INSERT INTO QRSIRKET..STKKART (STKKOD,STKCINSI) VALUES ('TS-001','TEST')")
-        Veri("INSERT INTO QRSIRKET..STKHAR (STKHARSTKKOD,STKHARANADEPO,STKHARTAR,STKHARGCFLAG,STKHARTIPI,STKHARKAYNAK,STKHARMIKTAR) VALUES ('TS-001','D03','" & Date.Today.ToString("yyyy-MM-dd") & "',1,5,7,4)")
-        Veri("INSERT INTO QRSIRKET..TURTRECFIS (URTRECKOD,URTRECACIKLAMA,URTRECSTKKOD,URTRECTIP) VALUES ('TS-REC','TEST','TS-001',1)")
-        Veri("INSERT INTO QRSIRKET..TURTRECHAR (URTRECKOD,URTRECSTKKOD,URTRECSTKCINS,URTRECSTKBRM,URTRECMIKTAR,URTRECOPR,URTRECOPRSURE,URTRECSETUPSURE,URTRECISTASYON,URTRECSIRA) VALUES ('TS-REC','TS-001','TEST','AD',2,'R01;R02','00:10;00:20','00:05;','M01;',1)")
+        Ui.Veri("INSERT INTO QRSIRKET..STKKART (STKKOD,STKCINSI) VALUES ('TS-001','TEST')")
+        Ui.Veri("INSERT INTO QRSIRKET..STKHAR (STKHARSTKKOD,STKHARANADEPO,STKHARTAR,STKHARGCFLAG,STKHARTIPI,STKHARKAYNAK,STKHARMIKTAR) VALUES ('TS-001','D03','" & Date.Today.ToString("yyyy-MM-dd") & "',1,5,7,4)")
+        Ui.Veri("INSERT INTO QRSIRKET..TURTRECFIS (URTRECKOD,URTRECACIKLAMA,URTRECSTKKOD,URTRECTIP) VALUES ('TS-REC','TEST','TS-001',1)")
+        Ui.Veri("INSERT INTO QRSIRKET..TURTRECHAR (URTRECKOD,URTRECSTKKOD,URTRECSTKCINS,URTRECSTKBRM,URTRECMIKTAR,URTRECOPR,URTRECOPRSURE,URTRECSETUPSURE,URTRECISTASYON,URTRECSIRA) VALUES ('TS-REC','TS-001','TEST','AD',2,'R01;R02','00:10;00:20','00:05;','M01;',1)")
         Try
             Dim f = Ac()
             Ui.Calistir(Sub()
@@ -274,10 +270,10 @@ Public Class StokMaliyetTests
                             f.Dispose()
                         End Sub)
         Finally
-            Veri("DELETE FROM QRSIRKET..TURTRECHAR WHERE URTRECKOD='TS-REC'")
-            Veri("DELETE FROM QRSIRKET..TURTRECFIS WHERE URTRECKOD='TS-REC'")
-            Veri("DELETE FROM QRSIRKET..STKHAR WHERE STKHARSTKKOD='TS-001'")
-            Veri("DELETE FROM QRSIRKET..STKKART WHERE STKKOD='TS-001'")
+            Ui.Veri("DELETE FROM QRSIRKET..TURTRECHAR WHERE URTRECKOD='TS-REC'")
+            Ui.Veri("DELETE FROM QRSIRKET..TURTRECFIS WHERE URTRECKOD='TS-REC'")
+            Ui.Veri("DELETE FROM QRSIRKET..STKHAR WHERE STKHARSTKKOD='TS-001'")
+            Ui.Veri("DELETE FROM QRSIRKET..STKKART WHERE STKKOD='TS-001'")
         End Try
     End Sub
 End Class

@@ -96,6 +96,16 @@ Public Module Ui
         Return Enumerable.Range(0, view.DataRowCount).Select(Function(i) String.Join("|", alanlar.Select(Function(a) yaz(view.GetRowCellValue(i, a))))).ToArray()
     End Function
 
+    ''' <summary>Runs the tests' own SQL through the stand-in on the program's connection.</summary>
+    Public Sub Veri(sql As String)
+        Calistir(Sub()
+                     Using baglan As New SqlClient.SqlConnection(ObredexCommon.Islemler.Command.Connection.ConnectionString)
+                         baglan.Open()
+                         Call New SqlClient.SqlCommand(sql, baglan).ExecuteNonQuery()
+                     End Using
+                 End Sub)
+    End Sub
+
     ''' <summary>Runs an action on the UI thread that should show no message; messages shown are closed and fail the test with their texts.</summary>
     Public Sub Mesajsiz(eylem As Action)
         Dim sonuc = Baslat(eylem)

@@ -527,6 +527,14 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         Friend Sub KaynakAyarla(kaynak As Object)
             Dim gorunum As DataView = If(TypeOf kaynak Is DataTable, DirectCast(kaynak, DataTable).DefaultView, TryCast(kaynak, DataView))
+            ' As in DevExpress, the view's sorting and filter stay when the data source changes (until ClearSorting/ClearColumnsFilter).
+            If Veri IsNot Nothing AndAlso gorunum IsNot Nothing Then
+                Try
+                    gorunum.Sort = Veri.Sort
+                    gorunum.RowFilter = Veri.RowFilter
+                Catch ex As Exception When TypeOf ex Is IndexOutOfRangeException OrElse TypeOf ex Is EvaluateException
+                End Try
+            End If
             If dinlenen IsNot Nothing Then RemoveHandler dinlenen.Columns.CollectionChanged, AddressOf VeriKolonlariDegisti
             If Veri IsNot Nothing Then RemoveHandler Veri.ListChanged, AddressOf VeriDegisti
             Veri = gorunum
