@@ -318,6 +318,13 @@ OPTION (MAXRECURSION 100)"
             Dim da As New SqlClient.SqlDataAdapter(Komut)
             Dim dt As New DataTable
             da.Fill(dt)
+            ' An operation's station is the SIRANO-th entry of URTRECISTASYON. Rows whose station is
+            ' in atla are left out of the listing.
+            For Each satir As DataRow In dt.Select("SIRANO > 0")
+                Dim istasyonlar() As String = satir("URTRECISTASYON").ToString.Split(";"c)
+                If satir("SIRANO") <= istasyonlar.Length AndAlso atla.Contains("'" & istasyonlar(satir("SIRANO") - 1).Trim & "'") Then satir.Delete()
+            Next
+            dt.AcceptChanges()
             ' The table is bound before the cost columns are added. The added columns still belong
             ' to the bound table, so the grid and the pivot both see them.
             GridControl1.DataSource = dt

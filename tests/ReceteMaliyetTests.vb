@@ -148,6 +148,24 @@ Public Class ReceteMaliyetTests
                     End Sub)
     End Sub
 
+    ''' <summary>An operation is left out when its own station (the SIRANO-th of the line's stations) is excluded.</summary>
+    <Fact>
+    Public Sub Liste_haric_istasyonlarin_operasyonlarini_cikarir()
+        Dim f = Ac()
+        Ui.Calistir(Sub()
+                        f.txtIstasyonSec.EditValue = "M02"
+                        f.btnIstasyonEkle.PerformClick()
+                    End Sub)
+        Listele(f, "REC-KURABIYE")
+        Ui.Calistir(Sub()
+                        Dim operasyonlar = Ui.Satirlar(f.GridViewReceteMaliyetDetay, "URTEMRHAROPERASYON")
+                        Assert.Equal(9, operasyonlar.Length)
+                        Assert.DoesNotContain("DINLENDIRME", operasyonlar)
+                        Assert.Contains("KARISTIRMA", operasyonlar)
+                        f.Dispose()
+                    End Sub)
+    End Sub
+
     <Fact>
     Public Sub Liste_bilinmeyen_recetede_kriterlerde_kalir()
         Dim f = Ac()
