@@ -52,12 +52,12 @@ CREATE TABLE qrsirket.stkhar (
     stkharozkod1 varchar(20) NOT NULL DEFAULT ''
 );
 
--- Stations; rates per minute.
+-- Stations; rates per minute (a rate may be left NULL).
 CREATE TABLE qrsirket.tmakine (
     makkod varchar(20) PRIMARY KEY,
     makadi varchar(60) NOT NULL DEFAULT '',
-    makiscilikmaliyet numeric(18,6) NOT NULL DEFAULT 0,
-    makgenelurtmaliyet numeric(18,6) NOT NULL DEFAULT 0
+    makiscilikmaliyet numeric(18,6) DEFAULT 0,
+    makgenelurtmaliyet numeric(18,6) DEFAULT 0
 );
 
 -- Operations; URTROTAISLCINS 'FASON İMALAT' marks subcontracting.

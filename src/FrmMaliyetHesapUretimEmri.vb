@@ -749,11 +749,11 @@ WHERE T1.URTISHARID = @URTISHARID"
     End Function
 
     ''' <summary>
-    ''' Blank or whitespace text counts as 0. Any other text goes through CDec, which throws on
-    ''' non-numeric input, and the error lands in the caller's Catch.
+    ''' A database NULL and blank or whitespace text count as 0. Any other value goes through CDec,
+    ''' which throws on non-numeric input, and the error lands in the caller's Catch.
     ''' </summary>
-    Friend Shared Function DecimalDeger(deger As String) As Decimal
-        If String.IsNullOrWhiteSpace(deger) Then
+    Friend Shared Function DecimalDeger(deger As Object) As Decimal
+        If IsDBNull(deger) OrElse String.IsNullOrWhiteSpace(deger) Then
             Return 0D
         End If
 

@@ -100,8 +100,17 @@ Public Class UretimEmriMaliyetTests
                                      alanlar.Select(Function(p) p.Name))
                         Assert.Contains("fld_URTEMRID", alanlar.Select(Function(p) p.Name))
                         Assert.All(alanlar, Sub(p) Assert.Equal(DevExpress.XtraPivotGrid.PivotArea.FilterArea, p.Area))
-                        f.Dispose()
                     End Sub)
+        ' A station rate left NULL counts as 0.
+        Ui.Veri("UPDATE QRSIRKET..TMAKINE SET MAKGENELURTMALIYET=NULL WHERE MAKKOD='M04'")
+        Try
+            Listele(f, "1001")
+            Assert.Contains("1001|MM-001|PAKETLEME|M04|100|45|0|54|0|54", Ui.Calistir(Function() Ui.Satirlar(f.GridViewDetay, "URTEMRID", "URTISHARSTKKOD", "URTISHAROPERASYON", "URTISHARISTASYON",
+                                                                                                           "MIKTAR", "URTISHARSURE", "SATINALMAMALIYET", "ISCILIKMALIYET", "GENELMALIYET", "MALIYET")))
+        Finally
+            Ui.Veri("UPDATE QRSIRKET..TMAKINE SET MAKGENELURTMALIYET=0.3 WHERE MAKKOD='M04'")
+            Ui.Calistir(Sub() f.Dispose())
+        End Try
     End Sub
 
     <Fact>
