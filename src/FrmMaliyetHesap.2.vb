@@ -101,6 +101,7 @@ Partial Public Class FrmMaliyetHesap
                     Else
                         dr.Close()
                     End If
+                    If Baglan.State = ConnectionState.Open Then Baglan.Close()
                 Catch ex As Exception
                     Msg.Hata(ex)
                 End Try
@@ -221,6 +222,7 @@ STKFTNO from " & islemler.SirketName & "..STKFISTIP WHERE 1=1 AND STKFTMODUL='1'
                     Else
                         dr.Close()
                     End If
+                    If Baglan.State = ConnectionState.Open Then Baglan.Close()
                 End If
             End If
         Catch ex As Exception

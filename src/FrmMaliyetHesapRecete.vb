@@ -43,6 +43,7 @@ Public Class FrmMaliyetHesapRecete
             Dim da As New SqlClient.SqlDataAdapter(Komut)
             Dim dt As New DataTable
             da.Fill(dt)
+            If Baglan.State = ConnectionState.Open Then Baglan.Close()
             txtIstasyonSec.Properties.DataSource = dt
             txtIstasyonSec.Properties.ValueMember = "MAKKOD"
             txtIstasyonSec.Properties.DisplayMember = "MAKADI"
@@ -53,7 +54,7 @@ Public Class FrmMaliyetHesapRecete
             dtIstasyonList.Columns.Add("MAKADI", GetType(String))
             GridControl2.DataSource = dtIstasyonList
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
@@ -438,6 +439,7 @@ OPTION (MAXRECURSION 100)"
                     End If
                 Next
             End If
+            If Baglan.State = ConnectionState.Open Then Baglan.Close()
         Catch ex As Exception
             Msg.Hata(ex)
         End Try

@@ -40,12 +40,13 @@ Public Class FrmMaliyetHesapUretimEmri
 
 
             ' Columns are added on every call, so this method must run only once per form. A
-            ' second call fails on the duplicate column names, and the empty Catch hides it.
+            ' second call fails on the duplicate column names, and the Catch shows the error.
             dtIstasyonList.Columns.Add("URTROTAKOD", GetType(System.String))
             dtIstasyonList.Columns.Add("URTROTAACIKLAMA", GetType(System.String))
             GridControl2.DataSource = dtIstasyonList
 
         Catch ex As Exception
+            Msg.Hata(ex)
         End Try
     End Sub
     Private Sub secOperasyonSil_ButtonClick(ByVal sender As Object, ByVal e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles secOperasyonSil.ButtonClick
@@ -147,7 +148,7 @@ Public Class FrmMaliyetHesapUretimEmri
             ObredexCommon.Obredex.Editors.HaneBoy.Column(Me.colTOPLAMSURE, ObredexCommon.Islemler.HaneBoy.Fiyat, ObredexCommon.Obredex.Editors.HaneBoy.ButtonType.None)
 
         Catch ex As Exception
-
+            Msg.Hata(ex)
         End Try
     End Sub
 
