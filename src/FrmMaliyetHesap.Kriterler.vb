@@ -19,12 +19,12 @@ Partial Public Class FrmMaliyetHesap
 
         ' Runs in the constructor, so the receipt-type list is filled before Load. Baglan is
         ' already created because field initializers run before the constructor body.
-        IslemTipGetir()
+        FisTipleriGetir()
     End Sub
 
     Dim Bekle As Boolean = False
     Dim Sayac As Integer = 0
-    Public Sub FrmRprCarEkstre_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+    Public Sub FrmMaliyetHesap_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
         Try
             Dim ozkod As New Obredex.Data.Eta.Titles(islemler.Command, Obredex.Enums.Moduller.Stok)
             Dim oz As Obredex.Data.Eta.Titles.IResult = ozkod.Islem(Obredex.Data.Eta.Titles.Type.Ozel)
@@ -111,7 +111,7 @@ Partial Public Class FrmMaliyetHesap
         End Try
     End Sub
 
-    Sub IslemTipGetir()
+    Sub FisTipleriGetir()
         Try
             If Baglan.State = ConnectionState.Open Then Baglan.Close()
             Baglan.Open()
@@ -178,7 +178,7 @@ STKFTNO from " & islemler.SirketName & "..STKFISTIP WHERE 1=1 AND STKFTMODUL='1'
         End Try
     End Sub
 
-    Private Sub txStkHarOzKod_ButtonClick(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtStkHarOzKod1.ButtonClick
+    Private Sub txtStkHarOzKod1_ButtonClick(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtStkHarOzKod1.ButtonClick
         Try
             ' The transaction special code always opens list 9, regardless of Tag.
             Dim frm As New ObredexForms.FrmListOzkod(9, Obredex.Enums.Moduller.Stok)

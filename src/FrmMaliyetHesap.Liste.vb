@@ -326,7 +326,7 @@ ORDER BY T1.STKKOD"
     ''' Bekle is raised by any criteria edit. Closing then needs confirmation, and only OK lets the
     ''' form close.
     ''' </summary>
-    Private Sub FrmRprCarEkstre_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmMaliyetHesap_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             If Bekle Then
                 If Msg.Sor(Msg.AskClose, True) = DialogResult.OK Then

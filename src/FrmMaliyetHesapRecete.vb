@@ -19,7 +19,7 @@ Public Class FrmMaliyetHesapRecete
             Dim Layout As New Editors.SaveRestore(LayoutPath, KulKod)
             Layout.EventObject(PivotGridControl1, MyBase.Name)
             Layout.EventObject(GridViewReceteMaliyetDetay, MyBase.Name)
-            OperasyonGetir()
+            IstasyonGetir()
 
 
         Catch ex As Exception
@@ -31,7 +31,7 @@ Public Class FrmMaliyetHesapRecete
     ''' It is called once from the constructor. A second call would add duplicate columns to
     ''' dtIstasyonList and fail.
     ''' </summary>
-    Sub OperasyonGetir()
+    Sub IstasyonGetir()
         Try
             ' The form-level connection is shared between methods. Closing it first avoids an
             ' error when Open is called on an already open connection.
@@ -112,7 +112,7 @@ Public Class FrmMaliyetHesapRecete
     ''' Applies the number formats: HaneBoy.Fiyat for lira values and HaneBoy.DovizFiyat for most
     ''' currency prices and rates.
     ''' </summary>
-    Sub FrmRprCarEkstre_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Sub FrmMaliyetHesapRecete_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim Titles As New Data.Eta.Titles(Command, Enums.Moduller.MaliyetHesaplama)
             Dim Result As Data.Eta.Titles.IResult = Titles.Islem(Data.Eta.Titles.Type.AlanAdi)
@@ -477,7 +477,7 @@ OPTION (MAXRECURSION 100)"
     ''' <summary>
     ''' Closing asks for confirmation only while Bekle is True. Yeni resets it to False.
     ''' </summary>
-    Private Sub FrmRprCarEkstre_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub FrmMaliyetHesapRecete_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Try
             If Bekle Then
                 If Msg.Sor(Msg.AskClose, True) = Windows.Forms.DialogResult.OK Then

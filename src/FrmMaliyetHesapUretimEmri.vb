@@ -94,7 +94,7 @@ Public Class FrmMaliyetHesapUretimEmri
             Msg.Hata(ex)
         End Try
     End Sub
-    Public Sub FrmRprCarEkstre_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Public Sub FrmMaliyetHesapUretimEmri_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             ' Defaults the rate date to today when the editor starts empty.
             If txtDovTarihi.EditValue Is Nothing Then txtDovTarihi.EditValue = Date.Today
@@ -174,7 +174,7 @@ Public Class FrmMaliyetHesapUretimEmri
 
     Public Sub btnListe_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnListe.ItemClick
         Try
-            ' Filters, sorting and focus are reset first because MaliyetRecete reads row handle i
+            ' Filters, sorting and focus are reset first because MaliyetUretimEmri reads row handle i
             ' from GridViewDetay and writes the result into dt(i). The two only line up while the
             ' view shows rows in data source order.
             GridViewDetay.ClearFindFilter()
@@ -182,17 +182,17 @@ Public Class FrmMaliyetHesapUretimEmri
             GridViewDetay.ClearSorting()
             GridViewDetay.FocusedRowHandle = -1
 
-            ' MaliyetRecete catches its own errors, so CloseForm is reached even when the listing
+            ' MaliyetUretimEmri catches its own errors, so CloseForm is reached even when the listing
             ' fails.
             DevExpress.XtraSplashScreen.SplashScreenManager.ShowForm(GetType(ObredexComponents.ObredexWaitForm1))
-            MaliyetRecete()
+            MaliyetUretimEmri()
             DevExpress.XtraSplashScreen.SplashScreenManager.CloseForm()
         Catch ex As Exception
             Msg.Hata(ex)
         End Try
     End Sub
 
-    Public Sub MaliyetRecete()
+    Public Sub MaliyetUretimEmri()
         Try
 
             Dim urtEmrId As Integer
@@ -495,7 +495,7 @@ OPTION (MAXRECURSION 100)"
             Msg.Hata(ex)
         End Try
     End Sub
-    Private Sub FrmRprCarEkstre_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub FrmMaliyetHesapUretimEmri_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
 
             ' Asks for confirmation only while Bekle is True; Yeni resets it to False.
