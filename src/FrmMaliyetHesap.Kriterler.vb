@@ -124,11 +124,11 @@ Partial Public Class FrmMaliyetHesap
             ' value is STKFTNO and its text is number and code, e.g. 3 and ABC show as "3-ABC".
             cmd2.CommandText = "select STKFTKOD,CAST(STKFTNO AS varchar) + '-'+ STKFTKOD AS STKFTKOD2,
 STKFTNO from " & islemler.SirketName & "..STKFISTIP WHERE 1=1 AND STKFTMODUL='1' AND STKFTONAY=1 ORDER BY STKFTNO ASC"
-            Dim TableVadeGun As New DataTable
-            da.Fill(TableVadeGun)
-            For i As Integer = 0 To TableVadeGun.Rows.Count - 1
+            Dim TableFisTipleri As New DataTable
+            da.Fill(TableFisTipleri)
+            For i As Integer = 0 To TableFisTipleri.Rows.Count - 1
                 ' Every type starts checked, the same state Yeni restores.
-                CheckedListBoxFisTipleri.Items.Add(TableVadeGun(i).Item("STKFTNO"), TableVadeGun(i).Item("STKFTKOD2"), CheckState.Checked, True)
+                CheckedListBoxFisTipleri.Items.Add(TableFisTipleri(i).Item("STKFTNO"), TableFisTipleri(i).Item("STKFTKOD2"), CheckState.Checked, True)
             Next
             ' The connection is closed only on success. After an error it stays open until the
             ' next lookup closes it before reopening.

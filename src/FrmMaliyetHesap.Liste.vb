@@ -53,10 +53,10 @@ Partial Public Class FrmMaliyetHesap
 
     Public Sub Maliyet()
         Try
-            Dim AnaDepKod As String = txtStkHarOzKod1.Text.Trim
+            Dim Operasyon As String = txtStkHarOzKod1.Text.Trim
 
-            Dim stAdreDo As String = txtStkKodu.Text.Trim
-            Dim stAdresuR As String = txtStkKodu2.Text.Trim
+            Dim strStkKodBas As String = txtStkKodu.Text.Trim
+            Dim strStkKodBit As String = txtStkKodu2.Text.Trim
             Dim strStkKodu As String = txtStkKodu.Text.Trim
 
             Dim DepoKodu As String = txtDepoKodu.Text.Trim
@@ -157,7 +157,7 @@ Partial Public Class FrmMaliyetHesap
             ' When both code boxes are filled, a code range is used. Otherwise the first box is
             ' searched within code plus both name fields. If only the second box is filled, no
             ' code filter is applied.
-            If Not stAdreDo = "" And Not stAdresuR = "" Then
+            If Not strStkKodBas = "" And Not strStkKodBit = "" Then
                 ozelKod = " AND T1.STKKOD BETWEEN @StkKodBas AND @StkKodBit"
             ElseIf Not strStkKodu = "" Then
                 ozelKod = " AND (T1.STKKOD + ' ' + T1.STKCINSI + ' ' + T1.STKCINSI2 LIKE '%' + @StkKodu + '%')"
@@ -230,8 +230,8 @@ ORDER BY T1.STKKOD"
 
             ' All four parameters are always added. The ones the built text does not reference are
             ' ignored by SQL Server.
-            cmd.Parameters.AddWithValue("@StkKodBas", stAdreDo)
-            cmd.Parameters.AddWithValue("@StkKodBit", stAdresuR)
+            cmd.Parameters.AddWithValue("@StkKodBas", strStkKodBas)
+            cmd.Parameters.AddWithValue("@StkKodBit", strStkKodBit)
             cmd.Parameters.AddWithValue("@StkKodu", strStkKodu)
             cmd.Parameters.AddWithValue("@DepoKodu", DepoKodu)
 
@@ -270,19 +270,19 @@ ORDER BY T1.STKKOD"
 
                     Dim DepMaliyetFiyat As Decimal = 0
 
-                    Dim AdreseDoMaliyet As New Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam
-                    AdreseDoMaliyet = manageUretim.MaliyetHesaplaTeorik(True, StkKodu, StokBakiyesi, cmd, 1, strFisTipleri, strKaynak, AnaDepKod, 0)
+                    Dim StokMaliyet As New Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam
+                    StokMaliyet = manageUretim.MaliyetHesaplaTeorik(True, StkKodu, StokBakiyesi, cmd, 1, strFisTipleri, strKaynak, Operasyon, 0)
 
                     ' Warehouse cost is unit cost times balance, e.g. 12.5 × 40 = 500. The euro
                     ' and dollar columns follow the same rule.
-                    ds(i)("DEPOMALIYET") = AdreseDoMaliyet.ToplamMaliyet * StokBakiyesi
-                    ds(i)("MALIYET") = AdreseDoMaliyet.ToplamMaliyet
-                    ds(i)("DEPOMALIYETEURO") = AdreseDoMaliyet.ToplamMaliyetEuro * StokBakiyesi
-                    ds(i)("MALIYETEURO") = AdreseDoMaliyet.ToplamMaliyetEuro
-                    ds(i)("DEPOMALIYETUSD") = AdreseDoMaliyet.ToplamMaliyetUsd * StokBakiyesi
-                    ds(i)("MALIYETUSD") = AdreseDoMaliyet.ToplamMaliyetUsd
+                    ds(i)("DEPOMALIYET") = StokMaliyet.ToplamMaliyet * StokBakiyesi
+                    ds(i)("MALIYET") = StokMaliyet.ToplamMaliyet
+                    ds(i)("DEPOMALIYETEURO") = StokMaliyet.ToplamMaliyetEuro * StokBakiyesi
+                    ds(i)("MALIYETEURO") = StokMaliyet.ToplamMaliyetEuro
+                    ds(i)("DEPOMALIYETUSD") = StokMaliyet.ToplamMaliyetUsd * StokBakiyesi
+                    ds(i)("MALIYETUSD") = StokMaliyet.ToplamMaliyetUsd
                     ' This marks rows whose cost calculation flagged a missing cost.
-                    ds(i)("MALIYETSIZSATIR") = AdreseDoMaliyet.MaliyetsizSaha
+                    ds(i)("MALIYETSIZSATIR") = StokMaliyet.MaliyetsizSaha
                 Next
             End If
             XtraTabControl1.SelectedTabPage = tabRapor

@@ -81,18 +81,18 @@ Public Class FrmMaliyetHesapRecete
                 txtIstasyonSec.Focus()
                 Exit Sub
             End If
-            ' ilk counts existing rows whose trimmed code equals the selected value. Any match
+            ' eslesen counts existing rows whose trimmed code equals the selected value. Any match
             ' refuses the add.
-            Dim ilk As Integer = 0
+            Dim eslesen As Integer = 0
             For i As Integer = 0 To dtIstasyonList.Rows.Count - 1
-                Dim txtStokKod As String = dtIstasyonList(i).Item("MAKKOD").ToString.Trim
+                Dim MakKod As String = dtIstasyonList(i).Item("MAKKOD").ToString.Trim
                 Dim check As String = txtIstasyonSec.EditValue.ToString
-                If txtStokKod = check Then
-                    ilk = ilk + 1
+                If MakKod = check Then
+                    eslesen = eslesen + 1
                 End If
             Next
 
-            If ilk = 0 Then
+            If eslesen = 0 Then
                 ' Values come from the lookup's current row, so a valid selection must exist at
                 ' this point.
                 dtIstasyonList.Rows.Add(txtIstasyonSec.GetColumnValue("MAKKOD").ToString, txtIstasyonSec.GetColumnValue("MAKADI").ToString)
@@ -446,8 +446,8 @@ OPTION (MAXRECURSION 100)"
     End Sub
     Private Sub btnDisaVer_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnDisaVer.ItemClick
         Try
-            Dim a As New ObredexForms.FrmExport(GridViewReceteMaliyetDetay, "Stok Maliyet")
-            a.ShowDialog()
+            Dim frm As New ObredexForms.FrmExport(GridViewReceteMaliyetDetay, "Stok Maliyet")
+            frm.ShowDialog()
         Catch ex As Exception
             Msg.Hata(ex)
         End Try
@@ -518,9 +518,9 @@ OPTION (MAXRECURSION 100)"
 
     Private Sub txtEkleyen_ButtonClick(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs)
         Try
-            Dim FisListe As New ObredexForms.FrmListKulKart
-            If FisListe.ShowDialog = Windows.Forms.DialogResult.OK Then
-                TryCast(sender, DevExpress.XtraEditors.ButtonEdit).Text = FisListe.Result(0).KulKod
+            Dim frm As New ObredexForms.FrmListKulKart
+            If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
+                TryCast(sender, DevExpress.XtraEditors.ButtonEdit).Text = frm.Result(0).KulKod
             End If
         Catch ex As Exception
             Msg.Hata(ex)

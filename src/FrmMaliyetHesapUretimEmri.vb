@@ -100,8 +100,8 @@ Public Class FrmMaliyetHesapUretimEmri
             If txtDovTarihi.EditValue Is Nothing Then txtDovTarihi.EditValue = Date.Today
 
 
-            Dim navigator = New ObredexCommon.Obredex.Data.Eta.Titles(ObredexCommon.Islemler.Command, ObredexCommon.Obredex.Enums.Moduller.Stok)
-            Dim resultMenu = navigator.Islem(ObredexCommon.Obredex.Data.Eta.Titles.Type.Eta)
+            Dim Titles = New ObredexCommon.Obredex.Data.Eta.Titles(ObredexCommon.Islemler.Command, ObredexCommon.Obredex.Enums.Moduller.Stok)
+            Dim Result = Titles.Islem(ObredexCommon.Obredex.Data.Eta.Titles.Type.Eta)
             Dim sr As New ObredexCommon.Obredex.Editors.SaveRestore(ObredexCommon.Islemler.LayoutPath, ObredexCommon.Islemler.KulKod)
             sr.EventObject(Me.GridViewDetay, Me.Name)
 
@@ -465,8 +465,8 @@ OPTION (MAXRECURSION 100)"
     End Sub
     Private Sub btnDisaVer_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnDisaVer.ItemClick
         Try
-            Dim ll As New ObredexForms.FrmExport(GridViewDetay, "Stok Maliyet")
-            ll.ShowDialog()
+            Dim frm As New ObredexForms.FrmExport(GridViewDetay, "Stok Maliyet")
+            frm.ShowDialog()
         Catch ex As Exception
             Msg.Hata(ex)
         End Try
