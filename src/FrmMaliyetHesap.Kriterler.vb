@@ -168,7 +168,7 @@ STKFTNO from " & islemler.SirketName & "..STKFISTIP WHERE 1=1 AND STKFTMODUL='1'
 
             ' One handler serves all ten special-code editors. Each editor's Tag must hold an
             ' integer special-code number, which selects the list to open.
-            Dim frm As New ObredexForms.FrmListOzkod(CInt(DirectCast(TryCast(sender, DevExpress.XtraEditors.ButtonEdit), Control).Tag), Obredex.Enums.Moduller.Stok)
+            Dim frm As New ObredexForms.FrmListOzkod(CInt(TryCast(sender, DevExpress.XtraEditors.ButtonEdit).Tag), Obredex.Enums.Moduller.Stok)
             If frm.ShowDialog = DialogResult.OK Then
                 TryCast(sender, DevExpress.XtraEditors.ButtonEdit).Text = frm.Result(0).OzKod
 

@@ -190,9 +190,9 @@ STOK_BAKIYE AS (
         ISNULL(SUM(CASE WHEN T1.STKHARGCFLAG = 2 THEN T1.STKHARMIKTAR ELSE 0 END), 0) AS CIKIS
     FROM " & Islemler.SirketName & "..STKHAR T1 WITH (NOLOCK)
     WHERE STKHAROZELFIS = 0
-    " & If(strDetayliGirisTuru.ToString() = "", "", " AND STKHARGCFLAG IN(" & strDetayliGirisTuru & ")") & "
-    " & If(strFisTipleri.ToString() = "", "", " AND STKHARTIPI IN(" & strFisTipleri & ")") & "
-    " & If(strKaynak.ToString() = "", "", " AND STKHARKAYNAK IN(" & strKaynak & ")") & "
+    " & If(strDetayliGirisTuru = "", "", " AND STKHARGCFLAG IN(" & strDetayliGirisTuru & ")") & "
+    " & If(strFisTipleri = "", "", " AND STKHARTIPI IN(" & strFisTipleri & ")") & "
+    " & If(strKaynak = "", "", " AND STKHARKAYNAK IN(" & strKaynak & ")") & "
     " & strDepoKodu & "
     " & Zaman & "
     GROUP BY STKHARSTKKOD, STKHARANADEPO)
@@ -266,12 +266,9 @@ ORDER BY T1.STKKOD"
                     Dim manageUretim As New Obredex.Data.TTech.Manage.ManageUretim(cmd, Islemler.MasterName, Islemler.KulKod, Islemler.SirketName)
                     Dim StkKodu As String = ds(i)("STKKOD").ToString
                     ' DEPSTKBAKIYE is never null here because the query wraps it in ISNULL.
-                    Dim StokBakiyesi As Decimal = CDec(ds(i)("DEPSTKBAKIYE").ToString)
+                    Dim StokBakiyesi As Decimal = CDec(ds(i)("DEPSTKBAKIYE"))
 
-                    Dim DepMaliyetFiyat As Decimal = 0
-
-                    Dim StokMaliyet As New Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam
-                    StokMaliyet = manageUretim.MaliyetHesaplaTeorik(True, StkKodu, StokBakiyesi, cmd, 1, strFisTipleri, strKaynak, Operasyon, 0)
+                    Dim StokMaliyet As Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam = manageUretim.MaliyetHesaplaTeorik(True, StkKodu, StokBakiyesi, cmd, 1, strFisTipleri, strKaynak, Operasyon, 0)
 
                     ' Warehouse cost is unit cost times balance, e.g. 12.5 × 40 = 500. The euro
                     ' and dollar columns follow the same rule.

@@ -363,11 +363,10 @@ OPTION (MAXRECURSION 100)"
                     Dim OPERASYONSURE As String = GridViewReceteMaliyetDetay.GetRowCellValue(i, "URTRECOPRSURE").ToString
                     Dim SETUPSURE As String = GridViewReceteMaliyetDetay.GetRowCellValue(i, "URTRECSETUPSURE").ToString
                     Dim ISTASYON As String = GridViewReceteMaliyetDetay.GetRowCellValue(i, "URTRECISTASYON").ToString
-                    Dim MIKTAR As Decimal = GridViewReceteMaliyetDetay.GetRowCellValue(i, "MIKTAR").ToString
-                    Dim Mali As New ObredexCommon.Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam
+                    Dim MIKTAR As Decimal = GridViewReceteMaliyetDetay.GetRowCellValue(i, "MIKTAR")
                     ' Purchase rows (SATINALMA) are passed with an empty operation and SIRANO 0.
                     ' Other rows pass their operation code and sequence number.
-                    Mali = tMali.MaliyetHesaplaTeorikSatir(STOKKOD, MIKTAR, Komut, "1", "", "", If(OPERASYON = "SATINALMA", "", OPERASYON), SIRANO, OPERASYONU, OPERASYONSURE, SETUPSURE, ISTASYON)
+                    Dim Mali As ObredexCommon.Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam = tMali.MaliyetHesaplaTeorikSatir(STOKKOD, MIKTAR, Komut, "1", "", "", If(OPERASYON = "SATINALMA", "", OPERASYON), SIRANO, OPERASYONU, OPERASYONSURE, SETUPSURE, ISTASYON)
                     dt(i)("GENELMALIYET") = Mali.GenelUretimMaliyet
                     dt(i)("GENELMALIYETEURO") = Mali.GenelUretimMaliyetEuro
                     dt(i)("GENELMALIYETUSD") = Mali.GenelUretimMaliyetUsd
@@ -418,8 +417,6 @@ OPTION (MAXRECURSION 100)"
                         cnt += 1
                         p.Options.ShowInCustomizationForm = True
                         p.AllowedAreas = DevExpress.XtraPivotGrid.PivotGridAllowedAreas.All
-
-                        Dim t As Type = c.ColumnType
 
                         ' Every field gets the HaneBoy.Fiyat numeric format, whatever the column
                         ' holds.

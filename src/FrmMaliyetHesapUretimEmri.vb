@@ -377,11 +377,9 @@ OPTION (MAXRECURSION 100)"
                 ' (order date, stock movement date or operation closing date).
                 Dim operasyonKurTarihi As Date = If(txtDovTarihi.EditValue Is Nothing, Date.Today, CDate(txtDovTarihi.EditValue).Date)
 
-                Dim maliyetSonuc As New MaliyetToplam
-
                 ' komut1 is passed on and its CommandText and parameters are replaced inside, so
                 ' the listing query on it is gone after this point.
-                maliyetSonuc = MaliyetHesaplaGerceklesen(stkKod, komut1, Miktar, takipNo, operasyon, UrtIsHarId, satirUrtEmrId, operasyonKurTarihi)
+                Dim maliyetSonuc As MaliyetToplam = MaliyetHesaplaGerceklesen(stkKod, komut1, Miktar, takipNo, operasyon, UrtIsHarId, satirUrtEmrId, operasyonKurTarihi)
 
                 dt(i)("GENELMALIYET") = maliyetSonuc.GenelUretimMaliyet
                 dt(i)("GENELMALIYETEURO") = maliyetSonuc.GenelUretimMaliyetEuro
@@ -443,7 +441,6 @@ OPTION (MAXRECURSION 100)"
                     pivotFld.Options.ShowInCustomizationForm = True ' true olan degerler ozelleştirme formlarında da gosterilir, ornegin kolonlar secilirken
                     pivotFld.AllowedAreas = DevExpress.XtraPivotGrid.PivotGridAllowedAreas.All ' alanin alabilecegi tum pozisyonlar
 
-                    Dim colType = col.ColumnType
                     pivotFld.ValueFormat.FormatType = DevExpress.Utils.FormatType.Numeric
                     pivotFld.ValueFormat.FormatString = ObredexCommon.Islemler.HaneBoy.Fiyat
 
