@@ -23,9 +23,8 @@ Public Class FrmMaliyetHesapUretimEmri
     End Sub
     Public Sub OperasyonGetir()
         Try
-            ' State 1 is ConnectionState.Open. The connection is reopened here and left open for
-            ' the queries that follow.
-            If Baglan.State = 1 Then Baglan.Close()
+            ' The connection is reopened here and left open for the queries that follow.
+            If Baglan.State = ConnectionState.Open Then Baglan.Close()
             Baglan.Open()
 
             Dim Komut1 As New SqlClient.SqlCommand
@@ -202,7 +201,7 @@ Public Class FrmMaliyetHesapUretimEmri
                 Exit Sub
             End If
 
-            If Baglan.State = 1 Then Baglan.Close()
+            If Baglan.State = ConnectionState.Open Then Baglan.Close()
             Baglan.Open()
             Dim komut1 As New SqlClient.SqlCommand
             komut1.Connection = Baglan
