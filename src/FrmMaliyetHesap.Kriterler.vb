@@ -128,7 +128,7 @@ STKFTNO from " & islemler.SirketName & "..STKFISTIP WHERE 1=1 AND STKFTMODUL='1'
             da.Fill(TableFisTipleri)
             For i As Integer = 0 To TableFisTipleri.Rows.Count - 1
                 ' Every type starts checked, the same state Yeni restores.
-                CheckedListBoxFisTipleri.Items.Add(TableFisTipleri(i).Item("STKFTNO"), TableFisTipleri(i).Item("STKFTKOD2"), CheckState.Checked, True)
+                CheckedListBoxFisTipleri.Items.Add(TableFisTipleri.Rows(i).Item("STKFTNO"), TableFisTipleri.Rows(i).Item("STKFTKOD2"), CheckState.Checked, True)
             Next
             ' The connection is closed only on success. After an error it stays open until the
             ' next lookup closes it before reopening.

@@ -264,22 +264,22 @@ ORDER BY T1.STKKOD"
                 ' the costs onto other items.
                 For i As Integer = 0 To ds.Rows.Count - 1
                     Dim manageUretim As New Obredex.Data.TTech.Manage.ManageUretim(cmd, Islemler.MasterName, Islemler.KulKod, Islemler.SirketName)
-                    Dim StkKodu As String = ds(i)("STKKOD").ToString
+                    Dim StkKodu As String = ds.Rows(i)("STKKOD").ToString
                     ' DEPSTKBAKIYE is never null here because the query wraps it in ISNULL.
-                    Dim StokBakiyesi As Decimal = CDec(ds(i)("DEPSTKBAKIYE"))
+                    Dim StokBakiyesi As Decimal = CDec(ds.Rows(i)("DEPSTKBAKIYE"))
 
                     Dim StokMaliyet As Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam = manageUretim.MaliyetHesaplaTeorik(True, StkKodu, StokBakiyesi, cmd, 1, strFisTipleri, strKaynak, Operasyon, 0)
 
                     ' Warehouse cost is unit cost times balance, e.g. 12.5 × 40 = 500. The euro
                     ' and dollar columns follow the same rule.
-                    ds(i)("DEPOMALIYET") = StokMaliyet.ToplamMaliyet * StokBakiyesi
-                    ds(i)("MALIYET") = StokMaliyet.ToplamMaliyet
-                    ds(i)("DEPOMALIYETEURO") = StokMaliyet.ToplamMaliyetEuro * StokBakiyesi
-                    ds(i)("MALIYETEURO") = StokMaliyet.ToplamMaliyetEuro
-                    ds(i)("DEPOMALIYETUSD") = StokMaliyet.ToplamMaliyetUsd * StokBakiyesi
-                    ds(i)("MALIYETUSD") = StokMaliyet.ToplamMaliyetUsd
+                    ds.Rows(i)("DEPOMALIYET") = StokMaliyet.ToplamMaliyet * StokBakiyesi
+                    ds.Rows(i)("MALIYET") = StokMaliyet.ToplamMaliyet
+                    ds.Rows(i)("DEPOMALIYETEURO") = StokMaliyet.ToplamMaliyetEuro * StokBakiyesi
+                    ds.Rows(i)("MALIYETEURO") = StokMaliyet.ToplamMaliyetEuro
+                    ds.Rows(i)("DEPOMALIYETUSD") = StokMaliyet.ToplamMaliyetUsd * StokBakiyesi
+                    ds.Rows(i)("MALIYETUSD") = StokMaliyet.ToplamMaliyetUsd
                     ' This marks rows whose cost calculation flagged a missing cost.
-                    ds(i)("MALIYETSIZSATIR") = StokMaliyet.MaliyetsizSaha
+                    ds.Rows(i)("MALIYETSIZSATIR") = StokMaliyet.MaliyetsizSaha
                 Next
             End If
             XtraTabControl1.SelectedTabPage = tabRapor

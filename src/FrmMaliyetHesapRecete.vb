@@ -85,7 +85,7 @@ Public Class FrmMaliyetHesapRecete
             ' refuses the add.
             Dim eslesen As Integer = 0
             For i As Integer = 0 To dtIstasyonList.Rows.Count - 1
-                Dim MakKod As String = dtIstasyonList(i).Item("MAKKOD").ToString.Trim
+                Dim MakKod As String = dtIstasyonList.Rows(i).Item("MAKKOD").ToString.Trim
                 Dim check As String = txtIstasyonSec.EditValue.ToString
                 If MakKod = check Then
                     eslesen = eslesen + 1
@@ -367,27 +367,27 @@ OPTION (MAXRECURSION 100)"
                     ' Purchase rows (SATINALMA) are passed with an empty operation and SIRANO 0.
                     ' Other rows pass their operation code and sequence number.
                     Dim Mali As ObredexCommon.Obredex.Data.TTech.Manage.ManageUretim.MaliyetToplam = tMali.MaliyetHesaplaTeorikSatir(STOKKOD, MIKTAR, Komut, "1", "", "", If(OPERASYON = "SATINALMA", "", OPERASYON), SIRANO, OPERASYONU, OPERASYONSURE, SETUPSURE, ISTASYON)
-                    dt(i)("GENELMALIYET") = Mali.GenelUretimMaliyet
-                    dt(i)("GENELMALIYETEURO") = Mali.GenelUretimMaliyetEuro
-                    dt(i)("GENELMALIYETUSD") = Mali.GenelUretimMaliyetUsd
+                    dt.Rows(i)("GENELMALIYET") = Mali.GenelUretimMaliyet
+                    dt.Rows(i)("GENELMALIYETEURO") = Mali.GenelUretimMaliyetEuro
+                    dt.Rows(i)("GENELMALIYETUSD") = Mali.GenelUretimMaliyetUsd
 
-                    dt(i)("ISCILIKMALIYET") = Mali.IscilikMaliyet
-                    dt(i)("ISCILIKMALIYETEURO") = Mali.IscilikMaliyetEuro
-                    dt(i)("ISCILIKMALIYETUSD") = Mali.IscilikMaliyetUsd
+                    dt.Rows(i)("ISCILIKMALIYET") = Mali.IscilikMaliyet
+                    dt.Rows(i)("ISCILIKMALIYETEURO") = Mali.IscilikMaliyetEuro
+                    dt.Rows(i)("ISCILIKMALIYETUSD") = Mali.IscilikMaliyetUsd
 
-                    dt(i)("SATINALMAMALIYET") = Mali.SatinalmaMaliyet
-                    dt(i)("SATINALMAMALIYETEURO") = Mali.SatinalmaMaliyetEuro
-                    dt(i)("SATINALMAMALIYETUSD") = Mali.SatinalmaMaliyetUsd
+                    dt.Rows(i)("SATINALMAMALIYET") = Mali.SatinalmaMaliyet
+                    dt.Rows(i)("SATINALMAMALIYETEURO") = Mali.SatinalmaMaliyetEuro
+                    dt.Rows(i)("SATINALMAMALIYETUSD") = Mali.SatinalmaMaliyetUsd
 
-                    dt(i)("BIRIMMALIYET") = Mali.BirimMaliyet
-                    dt(i)("MALIYET") = Mali.ToplamMaliyet
-                    dt(i)("BIRIMMALIYETEURO") = Mali.BirimMaliyetEuro
-                    dt(i)("MALIYETEURO") = Mali.ToplamMaliyetEuro
-                    dt(i)("BIRIMMALIYETUSD") = Mali.BirimMaliyetUsd
-                    dt(i)("MALIYETUSD") = Mali.ToplamMaliyetUsd
-                    dt(i)("TOPLAMSURE") = Mali.ToplamSure
-                    dt(i)("EUROKUR") = Mali.EurKur
-                    dt(i)("USDKUR") = Mali.UsdKur
+                    dt.Rows(i)("BIRIMMALIYET") = Mali.BirimMaliyet
+                    dt.Rows(i)("MALIYET") = Mali.ToplamMaliyet
+                    dt.Rows(i)("BIRIMMALIYETEURO") = Mali.BirimMaliyetEuro
+                    dt.Rows(i)("MALIYETEURO") = Mali.ToplamMaliyetEuro
+                    dt.Rows(i)("BIRIMMALIYETUSD") = Mali.BirimMaliyetUsd
+                    dt.Rows(i)("MALIYETUSD") = Mali.ToplamMaliyetUsd
+                    dt.Rows(i)("TOPLAMSURE") = Mali.ToplamSure
+                    dt.Rows(i)("EUROKUR") = Mali.EurKur
+                    dt.Rows(i)("USDKUR") = Mali.UsdKur
 
                 Next
 

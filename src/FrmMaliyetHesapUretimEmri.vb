@@ -74,7 +74,7 @@ Public Class FrmMaliyetHesapUretimEmri
                 For i As Integer = 0 To dtIstasyonList.Rows.Count - 1 Step 1
                     ' The stored code is trimmed but EditValue is not, so codes with trailing
                     ' spaces compare as different.
-                    If dtIstasyonList(i)("URTROTAKOD").ToString.Trim = txtOperasyonSec.EditValue.ToString Then
+                    If dtIstasyonList.Rows(i)("URTROTAKOD").ToString.Trim = txtOperasyonSec.EditValue.ToString Then
                         c += 1
                     End If
                 Next
@@ -380,36 +380,36 @@ OPTION (MAXRECURSION 100)"
                 ' the listing query on it is gone after this point.
                 Dim maliyetSonuc As MaliyetToplam = MaliyetHesaplaGerceklesen(stkKod, komut1, Miktar, takipNo, operasyon, UrtIsHarId, satirUrtEmrId, operasyonKurTarihi)
 
-                dt(i)("GENELMALIYET") = maliyetSonuc.GenelUretimMaliyet
-                dt(i)("GENELMALIYETEURO") = maliyetSonuc.GenelUretimMaliyetEuro
-                dt(i)("GENELMALIYETUSD") = maliyetSonuc.GenelUretimMaliyetUsd
+                dt.Rows(i)("GENELMALIYET") = maliyetSonuc.GenelUretimMaliyet
+                dt.Rows(i)("GENELMALIYETEURO") = maliyetSonuc.GenelUretimMaliyetEuro
+                dt.Rows(i)("GENELMALIYETUSD") = maliyetSonuc.GenelUretimMaliyetUsd
 
-                dt(i)("ISCILIKMALIYET") = maliyetSonuc.IscilikMaliyet
-                dt(i)("ISCILIKMALIYETEURO") = maliyetSonuc.IscilikMaliyetEuro
-                dt(i)("ISCILIKMALIYETUSD") = maliyetSonuc.IscilikMaliyetUsd
+                dt.Rows(i)("ISCILIKMALIYET") = maliyetSonuc.IscilikMaliyet
+                dt.Rows(i)("ISCILIKMALIYETEURO") = maliyetSonuc.IscilikMaliyetEuro
+                dt.Rows(i)("ISCILIKMALIYETUSD") = maliyetSonuc.IscilikMaliyetUsd
 
-                dt(i)("SATINALMAMALIYET") = maliyetSonuc.SatinalmaMaliyet
-                dt(i)("SATINALMAMALIYETEURO") = maliyetSonuc.SatinalmaMaliyetEuro
-                dt(i)("SATINALMAMALIYETUSD") = maliyetSonuc.SatinalmaMaliyetUsd
+                dt.Rows(i)("SATINALMAMALIYET") = maliyetSonuc.SatinalmaMaliyet
+                dt.Rows(i)("SATINALMAMALIYETEURO") = maliyetSonuc.SatinalmaMaliyetEuro
+                dt.Rows(i)("SATINALMAMALIYETUSD") = maliyetSonuc.SatinalmaMaliyetUsd
 
-                dt(i)("MALIYET") = maliyetSonuc.ToplamMaliyet
-                dt(i)("MALIYETEURO") = maliyetSonuc.ToplamMaliyetEuro
-                dt(i)("MALIYETUSD") = maliyetSonuc.ToplamMaliyetUsd
+                dt.Rows(i)("MALIYET") = maliyetSonuc.ToplamMaliyet
+                dt.Rows(i)("MALIYETEURO") = maliyetSonuc.ToplamMaliyetEuro
+                dt.Rows(i)("MALIYETUSD") = maliyetSonuc.ToplamMaliyetUsd
 
-                dt(i)("BIRIMMALIYET") = maliyetSonuc.BirimMaliyet
-                dt(i)("BIRIMMALIYETEURO") = maliyetSonuc.BirimMaliyetEuro
-                dt(i)("BIRIMMALIYETUSD") = maliyetSonuc.BirimMaliyetUsd
+                dt.Rows(i)("BIRIMMALIYET") = maliyetSonuc.BirimMaliyet
+                dt.Rows(i)("BIRIMMALIYETEURO") = maliyetSonuc.BirimMaliyetEuro
+                dt.Rows(i)("BIRIMMALIYETUSD") = maliyetSonuc.BirimMaliyetUsd
 
-                dt(i)("TOPLAMSURE") = maliyetSonuc.ToplamSure
+                dt.Rows(i)("TOPLAMSURE") = maliyetSonuc.ToplamSure
 
                 ' KURTARIHI stays DBNull for rows where no exchange rates were looked up, such as
                 ' rows with no cost source.
                 If maliyetSonuc.KurTarihi.HasValue Then
-                    dt(i)("KURTARIHI") = maliyetSonuc.KurTarihi.Value
+                    dt.Rows(i)("KURTARIHI") = maliyetSonuc.KurTarihi.Value
                 End If
 
-                dt(i)("EUROKUR") = maliyetSonuc.EurKur
-                dt(i)("USDKUR") = maliyetSonuc.UsdKur
+                dt.Rows(i)("EUROKUR") = maliyetSonuc.EurKur
+                dt.Rows(i)("USDKUR") = maliyetSonuc.UsdKur
 
 
             Next
