@@ -76,7 +76,7 @@ Partial Public Class FrmMaliyetHesap
             Dim strHarTarihilk As String = ""
             Dim strHarTarihson As String = ""
             Dim Zaman As String = ""
-            Dim ozelKod As String = ""
+            Dim StkKodSart As String = ""
             Dim Durum As Integer = 0
 
             ' Each checked module's value is added to a comma list, e.g. "1,3", which is used in
@@ -158,9 +158,9 @@ Partial Public Class FrmMaliyetHesap
             ' searched within code plus both name fields. If only the second box is filled, no
             ' code filter is applied.
             If Not strStkKodBas = "" And Not strStkKodBit = "" Then
-                ozelKod = " AND T1.STKKOD BETWEEN @StkKodBas AND @StkKodBit"
+                StkKodSart = " AND T1.STKKOD BETWEEN @StkKodBas AND @StkKodBit"
             ElseIf Not strStkKodu = "" Then
-                ozelKod = " AND (T1.STKKOD + ' ' + T1.STKCINSI + ' ' + T1.STKCINSI2 LIKE '%' + @StkKodu + '%')"
+                StkKodSart = " AND (T1.STKKOD + ' ' + T1.STKCINSI + ' ' + T1.STKCINSI2 LIKE '%' + @StkKodu + '%')"
             End If
 
             Dim depCik As String = ""
@@ -223,7 +223,7 @@ FROM " & Islemler.SirketName & "..STKKART T1 WITH (NOLOCK)
 LEFT JOIN STOK_BAKIYE T2 ON (T1.STKKOD = T2.STKHARSTKKOD)
 LEFT JOIN SONHARTARIH T3 ON (T1.STKKOD = T3.SONHARSTKKOD AND T2.STKHARANADEPO = T3.SONHARDEPKOD)
 WHERE 1=1 " & " AND ISNULL((T2.GIRIS - T2.CIKIS),0)>0 " & "
-" & ozelKod & "
+" & StkKodSart & "
 " & If(String.IsNullOrEmpty(DepoKodu), "", " AND T2.STKHARANADEPO = @DepoKodu") & "
 " & strKayit & "
 ORDER BY T1.STKKOD"
